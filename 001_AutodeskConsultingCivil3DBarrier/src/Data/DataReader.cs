@@ -1,0 +1,51 @@
+using Autodesk.AutoCAD.DatabaseServices;
+using Autodesk.Civil.DatabaseServices;
+using System.Linq;
+
+namespace Autodesk.Consulting.Civil3D.Barriers.Data
+{
+    class DataReader
+    {
+        public DataContainer Extract(Database acCurDb, Validations validations)
+        {
+            var dataContainer = new DataContainer();
+
+            // The transaction is never committed, because all objects are opened for read only.
+            using (Transaction acTrans = acCurDb.TransactionManager.StartTransaction())
+            {
+                var acBlkTbl = acTrans.GetObject(SymbolUtilityServices.GetBlockModelSpaceId(acCurDb), OpenMode.ForRead, false) as BlockTableRecord;
+                // Model space is walked once; anything neither a block reference nor an alignment
+                // is skipped.
+                foreach (var objectId in acBlkTbl)
+                {
+                    DBObject blkRefObj = acTrans.GetObject(objectId, OpenMode.ForRead);
+                    if (blkRefObj is BlockReference)
+                    {
+                        // DataContainer.Add decides from the object which list receives it.
+                        dataContainer.Add(blkRefObj);
+                    }
+                    if (blkRefObj is Alignment)
+                    {
+                        dataContainer.Add(blkRefObj);
+                    }
+                }
+
+                // Remove duplicates
+                dataContainer._blockPostList = dataContainer._blockPostList.GroupBy(i => i.Name).Select(j => j.First()).ToList();
+                // GroupBy keeps the first entry per name in model-space order, so later references
+                // with the same block name are dropped.
+                dataContainer._blockTerminalList = dataContainer._blockTerminalList.GroupBy(i => i.Name).Select(j => j.First()).ToList();
+
+                // Every layer in the table is read, including ones no entity uses.
+                var layerDictionary = acTrans.GetObject(acCurDb.LayerTableId, OpenMode.ForRead) as LayerTable;
+                foreach (var layerId in layerDictionary)
+                {
+                    var acLyrTblRec = acTrans.GetObject(layerId, OpenMode.ForRead) as LayerTableRecord;
+                    dataContainer.Add(acLyrTblRec);
+                }
+            }
+
+            return dataContainer;
+        }
+    }
+}

@@ -1,0 +1,213 @@
+using Autodesk.AutoCAD.EditorInput;
+using Autodesk.AutoCAD.DatabaseServices;
+using System;
+using System.Windows.Forms;
+using System.Collections.Generic;
+
+
+using app = Autodesk.AutoCAD.ApplicationServices.Core.Application;
+using Core = Autodesk.AutoCAD.ApplicationServices.Core;
+using acDbg = Autodesk.AutoCAD.DatabaseServices;
+using acDbgame = Autodesk.AutoCAD.DatabaseServices;
+
+namespace Sections
+{
+    public partial class Setpf : Form
+    {
+        public PromptSelectionResult Secresssss;
+        public Setpf()
+        {
+            InitializeComponent();
+            LSbox2.Items.Clear();
+            comboBox1.Items.Clear();
+
+
+            LSbox1.Items.Clear();
+        }
+
+
+        public void PFselID(ref int PFselID, ref int ALselID, ref PromptSelectionResult secress2)
+        {
+
+            // Either index is -1 when nothing is selected. comboBox1 only ever holds one
+            // alignment, so ALselID is 0 or -1.
+            PFselID = LSbox2.SelectedIndex;
+            ALselID = comboBox1.SelectedIndex;
+
+            secress2 = Secresssss;
+
+        }
+
+
+        private void okbtn_Click(object sender, EventArgs e)
+        {
+            DialogResult = DialogResult.OK;
+            Close();
+        }
+
+
+        private void Setpf_Load(object sender, EventArgs e)
+        {
+
+        }
+
+        private void comboBox1_SelectedIndexChanged(object sender, EventArgs e)
+        {
+
+        }
+
+        private void btnselALG_Click(object sender, EventArgs e)
+        {
+
+
+
+            // Clearing before the prompt stops profiles of a previously picked alignment from
+            // staying in the list.
+            LSbox2.Items.Clear();
+            comboBox1.Items.Clear();
+
+
+
+            Editor ed = Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument.Editor;
+
+            var Civdoc = Autodesk.Civil.ApplicationServices.CivilApplication.ActiveDocument;
+            Autodesk.AutoCAD.DatabaseServices.Database adb = Core.Application.DocumentManager.MdiActiveDocument.Database;
+
+            PromptEntityOptions opts = new PromptEntityOptions("\nSelect an Alignment");
+            opts.SetRejectMessage("\nObject must be an alignment.");
+            opts.AddAllowedClass(typeof(Autodesk.Civil.DatabaseServices.Alignment), false);
+
+
+            PromptEntityResult result = ed.GetEntity(opts);
+            ObjectId objId = result.ObjectId;
+
+
+            using (Autodesk.AutoCAD.DatabaseServices.Transaction acTrans = adb.TransactionManager.StartTransaction())
+            {
+                try
+                {
+                    var align = acTrans.GetObject(objId, OpenMode.ForRead) as Autodesk.Civil.DatabaseServices.Alignment;
+                    comboBox1.Items.Add(align.Name);
+                    comboBox1.SelectedIndex = 0;
+
+                    if (align.GetProfileIds() == null) { return; }
+
+                    ObjectIdCollection myObjIDcoll = align.GetProfileIds();
+
+                    List<string> myList = new List<string>();
+
+                    for (int i = 0; i < myObjIDcoll.Count; i++)
+                    {
+
+                        var pfL = acTrans.GetObject(align.GetProfileIds()[i], OpenMode.ForWrite) as Autodesk.Civil.DatabaseServices.Profile;
+
+
+                        myList.Add(pfL.Name);
+
+                    }
+
+
+                    // Names are added in GetProfileIds order, so a LSbox2 index points to the same
+                    // position in that collection.
+                    LSbox2.Items.AddRange(myList.ToArray());
+
+                }
+                catch (System.Exception ex)
+                { ed.WriteMessage("\n" + ex.Message); }
+
+
+
+
+
+                // The catch swallows errors, so the commit runs either way.
+                acTrans.Commit();
+            }
+
+
+
+        }
+
+        private void btnSelSecs_Click(object sender, EventArgs e)
+        {
+
+            LSbox1.Items.Clear();
+
+
+
+
+
+
+
+            Editor ed = app.DocumentManager.MdiActiveDocument.Editor;
+
+            var Civdoc = Autodesk.Civil.ApplicationServices.CivilApplication.ActiveDocument;
+            Autodesk.AutoCAD.DatabaseServices.Database adb = Core.Application.DocumentManager.MdiActiveDocument.Database;
+
+
+
+            PromptSelectionOptions Psec = new PromptSelectionOptions();
+            // An object picked twice is listed only once.
+            Psec.AllowDuplicates = false;
+            Psec.AllowSubSelections = true;
+
+            PromptSelectionResult Secresss = ed.GetSelection(Psec);
+
+            if (Secresss.Status != PromptStatus.OK) return;
+            // The whole selection is kept for the caller, including objects that are not sections.
+            // A cancelled prompt returns above and leaves the previous selection here, even though
+            // LSbox1 has already been cleared.
+            Secresssss = Secresss;
+
+            using (Autodesk.AutoCAD.DatabaseServices.Transaction acTrans = adb.TransactionManager.StartTransaction())
+            {
+
+                try
+                {
+                    double[] Sta = new double[Secresss.Value.Count];
+                    int p = 0;
+                    string Bname = "";
+                    List<string> SecLIST = new List<string>();
+                    for (int i = 0; i < Secresss.Value.Count; i++)
+                    {
+                        ObjectId objID = Secresss.Value[i].ObjectId;
+
+
+
+                        var sec = acTrans.GetObject(objID, OpenMode.ForWrite) as Autodesk.Civil.DatabaseServices.Section;
+                        if(sec==null){}else{
+                        // p counts only objects that are sections, so list numbers stay
+                        // consecutive. Sta is indexed by i, so slots for non-section objects stay
+                        // 0.
+                        p = p + 1;
+                         Autodesk.Civil.DatabaseServices.SectionPointCollection secpts = sec.SectionPoints;
+                        Sta[i] = sec.Station;
+
+                        // Metres within the kilometre, giving labels like 12345.678 ->
+                        // "12+345.678". The metres are not zero-padded (1005.5 -> "1+5.500"), and
+                        // a negative station floors down (-250 -> "-1+750.000").
+                        double rem2 = Sta[i] - System.Math.Floor(Sta[i] / 1000) * 1000;
+                        
+                            Bname = Convert.ToString(p) + "   STA =" + Convert.ToString(System.Math.Floor(Sta[i] / 1000)) + "+" + rem2.ToString("F3");
+                        SecLIST.Add(Convert.ToString(Bname));
+                        }
+
+
+
+
+
+                    }
+                    for (int i = 0; i < SecLIST.Count; i++)
+                    {
+                        LSbox1.Items.Add(SecLIST[i]);
+                    }
+
+                }
+                catch (System.Exception ex)
+                { ed.WriteMessage("\n" + ex.Message); }
+
+                acTrans.Commit();
+
+            }
+        }
+    }
+}
