@@ -1057,6 +1057,8 @@ Public Class Form1
                     edar = edar + 1
                 End If
             Next
+            ' The last station has no next one to flush it.
+            If Not node Then table2.Rows.Add(rows2) : table4.Rows.Add(rows4)
 
             Dim dv3 As DataView = New DataView(table2)
             DataGridView2.DataSource = dv3
