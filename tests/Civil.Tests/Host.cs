@@ -1,0 +1,59 @@
+using System;
+using System.Diagnostics;
+using System.IO;
+
+namespace Civil.Tests
+{
+    /// <summary>Runs the host stand-in, acad.exe, with plug-ins from the test's folder and a script on its standard input.</summary>
+    public static class Host
+    {
+        public static readonly string Folder = AppDomain.CurrentDomain.BaseDirectory;
+        public static readonly string Root = FindRoot();
+
+        private static string FindRoot()
+        {
+            var dir = Folder;
+            while (!File.Exists(Path.Combine(dir, "Civil.sln"))) dir = Path.GetDirectoryName(dir);
+            return dir;
+        }
+
+        public static string Example(string name) => Path.Combine(Root, "examples", name);
+
+        public static string NewFolder() => Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())).FullName;
+
+        /// <summary>Writes a drawing file and gives its path.</summary>
+        public static string Drawing(params string[] lines)
+        {
+            var path = Path.Combine(NewFolder(), "drawing.txt");
+            File.WriteAllLines(path, lines);
+            return path;
+        }
+
+        public static string Run(string drawing, string script, params string[] plugins) => RunIn(NewFolder(), drawing, script, plugins);
+
+        /// <summary>Runs the host with the given home folder, where file prompts offer their defaults.</summary>
+        public static string RunIn(string home, string drawing, string script, params string[] plugins)
+        {
+            var args = (drawing != null ? "--drawing \"" + drawing + "\" " : "") + string.Join(" ", Array.ConvertAll(plugins, p => "\"" + Path.Combine(Folder, p) + "\""));
+            var start = new ProcessStartInfo("mono", "\"" + Path.Combine(Folder, "acad.exe") + "\" " + args)
+            {
+                RedirectStandardInput = true,
+                RedirectStandardOutput = true,
+                RedirectStandardError = true,
+                UseShellExecute = false,
+                WorkingDirectory = Folder,
+            };
+            start.EnvironmentVariables["MONO_IOMAP"] = "all";
+            start.EnvironmentVariables["HOME"] = home;
+            using (var process = Process.Start(start))
+            {
+                var error = process.StandardError.ReadToEndAsync();
+                process.StandardInput.Write(script.Replace("\r\n", "\n"));
+                process.StandardInput.Close();
+                var output = process.StandardOutput.ReadToEnd();
+                if (!process.WaitForExit(120000)) { process.Kill(); throw new TimeoutException(output); }
+                return output + error.Result;
+            }
+        }
+    }
+}
