@@ -32,10 +32,13 @@ namespace Civil.Tests
         public static string Run(string drawing, string script, params string[] plugins) => RunIn(NewFolder(), drawing, script, plugins);
 
         /// <summary>Runs the host with the given home folder, where file prompts offer their defaults.</summary>
-        public static string RunIn(string home, string drawing, string script, params string[] plugins)
+        public static string RunIn(string home, string drawing, string script, params string[] plugins) => RunFrom(Folder, home, drawing, script, plugins);
+
+        /// <summary>Runs the acad.exe of the given folder, with plug-ins of that folder.</summary>
+        public static string RunFrom(string hostFolder, string home, string drawing, string script, params string[] plugins)
         {
-            var args = (drawing != null ? "--drawing \"" + drawing + "\" " : "") + string.Join(" ", Array.ConvertAll(plugins, p => "\"" + Path.Combine(Folder, p) + "\""));
-            var start = new ProcessStartInfo("mono", "\"" + Path.Combine(Folder, "acad.exe") + "\" " + args)
+            var args = (drawing != null ? "--drawing \"" + drawing + "\" " : "") + string.Join(" ", Array.ConvertAll(plugins, p => "\"" + Path.Combine(hostFolder, p) + "\""));
+            var start = new ProcessStartInfo("mono", "\"" + Path.Combine(hostFolder, "acad.exe") + "\" " + args)
             {
                 RedirectStandardInput = true,
                 RedirectStandardOutput = true,
