@@ -48,6 +48,12 @@ namespace StandIn
 
         public static void Start() => NewTimer();
 
+        /// <summary>Disposes the forms shown, while the graphics library is still there to do it.</summary>
+        public static void DisposeForms()
+        {
+            foreach (var form in Announced) form.Dispose();
+        }
+
         private static Timer NewTimer()
         {
             var timer = new Timer { Interval = 20 };

@@ -49,6 +49,7 @@ namespace StandIn
                 Terminal.Write(Environment.NewLine);
             }
             foreach (var app in Applications) app.Terminate();
+            DialogDriver.DisposeForms();
             return 0;
         }
 

@@ -1,6 +1,9 @@
 using System;
+using System.Collections.Generic;
 using System.Diagnostics;
 using System.IO;
+using System.Linq;
+using Autodesk.AutoCAD.DatabaseServices;
 
 namespace Civil.Tests
 {
@@ -16,6 +19,13 @@ namespace Civil.Tests
             while (!File.Exists(Path.Combine(dir, "Civil.sln"))) dir = Path.GetDirectoryName(dir);
             return dir;
         }
+
+        /// <summary>The objects that the last LIST of the output printed, of the given kind.</summary>
+        public static List<DrawingRecord> Listed(string output, string kind) =>
+            output.Substring(output.LastIndexOf("Command: LIST")).Split('\n').Skip(1)
+                .Where(l => l.StartsWith(kind + " ")).Select(DrawingRecord.Parse).ToList();
+
+        public static string Get(this DrawingRecord record, string key) => record.Text(key, null);
 
         public static string Example(string name) => Path.Combine(Root, "examples", name);
 

@@ -1,6 +1,5 @@
 using Es = Rendarex.SelneLor.Resources.Errors;
 
-using Ess = Rendarex.SelneLor.Resources.Msg;
 using Rendarex.SelneLor.Runtime;
 
 using AcDb = Autodesk.AutoCAD.DatabaseServices;

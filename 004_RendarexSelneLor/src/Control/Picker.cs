@@ -11,7 +11,6 @@ using Autodesk.AutoCAD.Geometry;
 
 using Es = Rendarex.SelneLor.Resources.Errors;
 
-using Ess = Rendarex.SelneLor.Resources.Msg;
 
 using Rendarex.SelneLor.Runtime;
 

@@ -1,0 +1,93 @@
+using System.Linq;
+using Xunit;
+
+namespace Civil.Tests
+{
+    /// <summary>004's commands: the coordinate grid and the construction table.</summary>
+    public class SelneLorTests
+    {
+        public const string Plugin = "Rendarex.SelneLor.dll";
+
+        /// <summary>Checks the model-space grid of corners (0,0) and (1000,500) at spacing 100 with N/E labels.</summary>
+        internal static void AssertModelGrid(string output)
+        {
+            var lines = Host.Listed(output, "LINE");
+            var texts = Host.Listed(output, "DBTEXT").Select(t => t.Get("text")).ToList();
+            Assert.Equal(6 + 11, lines.Count);
+            Assert.All(lines, l => Assert.Equal("C-Reticula-UTM", l.Get("layer")));
+            Assert.Contains(lines, l => l.Get("from") == "0,500,0" && l.Get("to") == "1000,500,0");
+            Assert.Contains(lines, l => l.Get("from") == "1000,0,0" && l.Get("to") == "1000,500,0");
+            Assert.Equal(Enumerable.Range(0, 6).Select(i => "N= " + (i * 100).ToString("N2"))
+                .Concat(Enumerable.Range(0, 11).Select(i => "E= " + (i * 100).ToString("N2"))), texts);
+        }
+
+        [Fact]
+        public void RTUTM_CK_DrawsTheGridInModelSpace()
+        {
+            AssertModelGrid(Host.Run(null, "RTUTM_CK\n0,0\n1000,500\n100\nEste\nLIST\n", Plugin));
+        }
+
+        [Fact]
+        public void RTUTM_CK_DrawsPlusMarksInPaperSpace()
+        {
+            var drawing = Host.Drawing("VIEWPORT handle=300 space=paper center=150,100 width=200 height=150", "CURRENT space=paper");
+            // Spacing 500 from start coordinate 1000,2000; the viewport is 200 x 150 paper units.
+            var output = Host.Run(drawing, "RTUTM_CK\n300\n500\n1000\n2000\n2\nLIST\n", Plugin);
+            var texts = Host.Listed(output, "DBTEXT").Select(t => t.Get("text")).ToList();
+            var marks = Host.Listed(output, "LINE");
+            Assert.All(marks, l => Assert.Equal("paper", l.Get("space")));
+            Assert.Equal(2 * texts.Count(t => t.StartsWith("X=")) * texts.Count(t => t.StartsWith("Y=")), marks.Count);
+            Assert.Equal(new[] { "Y= 2,000.00", "X= 1,000.00", "X= 1,500.00" }, texts.Take(3));
+            Assert.Contains(marks, l => l.Get("from") == "49,25,0" && l.Get("to") == "51,25,0");
+        }
+
+        public const string Parcel = "200";
+
+        /// <summary>The dialog's steps on examples/parcel.txt: EST at (200,100), PV the given point.</summary>
+        public static string CCScript(string pv) =>
+            "CCMEX\n!click btnSelPol\n" + Parcel + "\n!click btnSelEst\n200,100\n!click btnSelPV\n" + pv + "\n";
+
+        internal static void AssertConstructionTable(string output)
+        {
+            var table = Host.Listed(output, "TABLE").Single();
+            Assert.Equal("C-ANOT-CUADRO-CONST", table.Get("layer"));
+            Assert.Equal("300,300,0", table.Get("at"));
+            var cells = table.Get("cells").Split('|');
+            Assert.Equal(new[]
+            {
+                "0,0:CUADRO DE CONSTRUCCIÓN", "1,0:Lado", "1,2:Azimut", "1,3:Distancia", "1,4:VERTICES", "1,5:COORDENADAS",
+                "2,0:EST.", "2,1:PV", "2,5:Y", "2,6:X",
+                "3,4:1", "3,5:100.000", "3,6:200.000",
+                "4,0:1", "4,1:2", "4,2:0°0'0.00''", "4,3:100.000", "4,4:2", "4,5:200.000", "4,6:200.000",
+                // The arc side gives its arc length, not its chord of 70.711.
+                "5,0:2", "5,1:3", "5,2:315°0'0.00''", "5,3:074.880", "5,4:3", "5,5:250.000", "5,6:150.000",
+                "6,0:3", "6,1:4", "6,2:225°0'0.00''", "6,3:070.711", "6,4:4", "6,5:200.000", "6,6:100.000",
+                "7,0:4", "7,1:5", "7,2:180°0'0.00''", "7,3:100.000", "7,4:5", "7,5:100.000", "7,6:100.000",
+                "8,0:5", "8,1:1", "8,2:90°0'0.00''", "8,3:100.000", "8,4:1", "8,5:100.000", "8,6:200.000",
+                "9,0:ÁREA: 13,008.888 m2",
+            }, cells);
+            var labels = Host.Listed(output, "DBTEXT");
+            Assert.All(labels, l => Assert.Equal("C-ANOT-CC-VERT", l.Get("layer")));
+            Assert.Equal(new[] { "1@200,100,0", "2@200,200,0", "3@150,250,0", "4@100,200,0", "5@100,100,0" },
+                labels.Select(l => l.Get("text") + "@" + l.Get("at")));
+        }
+
+        [Fact]
+        public void CCMEX_InsertsTheConstructionTableAndVertexLabels()
+        {
+            var output = Host.Run(Host.Example("parcel.txt"), CCScript("200,200") +
+                "!set fieldDecimal 3\n!set fieldRumAzi 1\n!set enableLabels 1\n!click btnInsCC\n300,300\n!click btnClose\nLIST\n", Plugin);
+            AssertConstructionTable(output);
+        }
+
+        [Fact]
+        public void CCMEX_PVNotNextToESTIsRefusedAndNothingIsInserted()
+        {
+            var output = Host.Run(Host.Example("parcel.txt"), CCScript("150,250") + "!click OK\n!click btnInsCC\n!click OK\n!click btnClose\nLIST\n", Plugin);
+            Assert.Contains("[MessageBox: El punto de extensión debe estar definido a uno de los dos lados de la estación inicial.]", output);
+            Assert.Contains("[MessageBox: Punto visual faltante.]", output);
+            Assert.Empty(Host.Listed(output, "TABLE"));
+            Assert.Empty(Host.Listed(output, "DBTEXT"));
+        }
+    }
+}
