@@ -149,9 +149,6 @@ namespace Autodesk.AutoCAD.DatabaseServices
             }
         }
 
-        /// <summary>Runs once the object is in the drawing, to join what it refers to.</summary>
-        internal virtual void Loaded(DrawingRecord r) { }
-
         /// <summary>Gives the copy its own lists and arrays, so that changing one leaves the other as it was.</summary>
         internal static void CopyCollections(object copy)
         {

@@ -18,6 +18,8 @@ namespace Autodesk.AutoCAD.DatabaseServices
         private readonly List<string> order = new List<string>();
         public string Kind { get; }
         public bool Reading { get; }
+        /// <summary>The drawing being read or written, where handles are looked up.</summary>
+        public Database Database { get; set; }
 
         public DrawingRecord(string kind, bool reading) { Kind = kind; Reading = reading; }
 
@@ -71,9 +73,17 @@ namespace Autodesk.AutoCAD.DatabaseServices
 
         public Point3d Point(string key, Point3d value) => ParsePoint(Text(key, FormatPoint(value)));
 
+        /// <summary>Another object of the drawing, by its handle.</summary>
+        public ObjectId Reference(string key, ObjectId value)
+        {
+            var text = Text(key, Reading || value.IsNull ? null : value.Handle.ToString());
+            if (!Reading || text == null) return value;
+            return Database.GetObjectId(false, new Handle(long.Parse(text, NumberStyles.HexNumber)), 0);
+        }
+
         public T[] List<T>(string key, T[] items, Func<T, string> write, Func<string[], T> read)
         {
-            var text = Text(key, Reading ? null : string.Join(";", items.Select(write)));
+            var text = Text(key, Reading || items.Length == 0 ? null : string.Join(";", items.Select(write)));
             if (!Reading || text == null) return items;
             return text.Split(new[] { ';' }, StringSplitOptions.RemoveEmptyEntries).Select(p => read(p.Split(','))).ToArray();
         }
@@ -121,6 +131,7 @@ namespace Autodesk.AutoCAD.DatabaseServices
             }
             if (!Kinds.TryGetValue(record.Kind, out var type)) throw new FormatException("Unknown kind " + record.Kind);
             var obj = (DBObject)Activator.CreateInstance(type);
+            record.Database = db;
             long handle = record.Has("handle") ? long.Parse(record.Text("handle", null), NumberStyles.HexNumber) : 0;
             obj.Exchange(record);
             if (obj is SymbolTableRecord str)
@@ -135,7 +146,6 @@ namespace Autodesk.AutoCAD.DatabaseServices
                 space.AppendEntity(entity);
             }
             else db.AddObject(obj, handle);
-            obj.Loaded(record);
         }
 
         /// <summary>One line for the object, as the file holds it.</summary>

@@ -47,51 +47,24 @@ namespace Autodesk.AutoCAD.DatabaseServices
             return bulges[index] == 0 ? SegmentType.Line : SegmentType.Arc;
         }
 
+        private BulgeSegment Segment(int index) => new BulgeSegment(points[index], points[(index + 1) % points.Count], bulges[index]);
+
         public CircularArc2d GetArcSegment2dAt(int index)
         {
             if (GetSegmentType(index) != SegmentType.Arc) throw new Runtime.Exception(Runtime.ErrorStatus.InvalidInput, "eInvalidInput");
-            var a = points[index];
-            var b = points[(index + 1) % points.Count];
-            var bulge = bulges[index];
-            double chord = a.GetDistanceTo(b), angle = 4 * Math.Atan(Math.Abs(bulge));
-            double radius = chord / (2 * Math.Sin(angle / 2));
-            // The centre lies on the chord's perpendicular, to the left for a counterclockwise arc.
-            var left = new Vector2d(-(b.Y - a.Y) / chord, (b.X - a.X) / chord);
-            var mid = new Point2d((a.X + b.X) / 2, (a.Y + b.Y) / 2);
-            var center = mid + left * (Math.Sign(bulge) * radius * Math.Cos(angle / 2));
-            return new CircularArc2d(center, radius, a, b);
+            var segment = Segment(index);
+            return new CircularArc2d(segment.Center, segment.Radius, segment.A, segment.B);
         }
 
-        private double SegmentLength(int i)
-        {
-            var type = GetSegmentType(i);
-            if (type == SegmentType.Line) return points[i].GetDistanceTo(points[(i + 1) % points.Count]);
-            if (type == SegmentType.Arc) return GetArcSegment2dAt(i).Radius * 4 * Math.Atan(Math.Abs(bulges[i]));
-            return 0;
-        }
-
-        public double Length => Enumerable.Range(0, SegmentCount).Sum(SegmentLength);
+        public double Length => Enumerable.Range(0, SegmentCount).Where(i => GetSegmentType(i) != SegmentType.Coincident).Sum(i => Segment(i).Length);
 
         /// <summary>The enclosed area: the polygon of the vertices plus or minus each arc's circular segment.</summary>
-        public double Area
-        {
-            get
+        public double Area =>
+            Math.Abs(Enumerable.Range(0, points.Count).Sum(i =>
             {
-                double area = 0;
-                for (int i = 0; i < points.Count; i++)
-                {
-                    var a = points[i];
-                    var b = points[(i + 1) % points.Count];
-                    area += (a.X * b.Y - b.X * a.Y) / 2;
-                    if (GetSegmentType(i) == SegmentType.Arc)
-                    {
-                        double r = GetArcSegment2dAt(i).Radius, angle = 4 * Math.Atan(Math.Abs(bulges[i]));
-                        area += Math.Sign(bulges[i]) * r * r / 2 * (angle - Math.Sin(angle));
-                    }
-                }
-                return Math.Abs(area);
-            }
-        }
+                var segment = Segment(i);
+                return (segment.A.X * segment.B.Y - segment.B.X * segment.A.Y) / 2 + (GetSegmentType(i) == SegmentType.Arc ? segment.SegmentArea : 0);
+            }));
 
         internal override IEnumerable<Point3d> BoundingPoints => points.Select(p => new Point3d(p.X, p.Y, Elevation));
 

@@ -176,3 +176,48 @@ namespace Autodesk.AutoCAD.Geometry
     {
     }
 }
+
+namespace Autodesk.AutoCAD.Geometry
+{
+    /// <summary>A straight or circular piece of a path from A to B; a bulge is the tangent of a quarter of the arc's angle, positive counterclockwise.</summary>
+    internal struct BulgeSegment
+    {
+        public Point2d A, B;
+        public double Bulge;
+
+        public BulgeSegment(Point2d a, Point2d b, double bulge) { A = a; B = b; Bulge = bulge; }
+
+        public bool IsArc => Bulge != 0;
+        public double Chord => A.GetDistanceTo(B);
+        public double Angle => 4 * Math.Atan(Math.Abs(Bulge));
+        public double Radius => Chord / (2 * Math.Sin(Angle / 2));
+        public double Length => IsArc ? Radius * Angle : Chord;
+
+        /// <summary>The arc's centre: on the chord's perpendicular, to the left for a counterclockwise arc.</summary>
+        public Point2d Center
+        {
+            get
+            {
+                var left = new Vector2d(-(B.Y - A.Y) / Chord, (B.X - A.X) / Chord);
+                return new Point2d((A.X + B.X) / 2, (A.Y + B.Y) / 2) + left * (Math.Sign(Bulge) * Radius * Math.Cos(Angle / 2));
+            }
+        }
+
+        /// <summary>Area between the chord and the arc, signed as the bulge.</summary>
+        public double SegmentArea => IsArc ? Math.Sign(Bulge) * Radius * Radius / 2 * (Angle - Math.Sin(Angle)) : 0;
+
+        /// <summary>The point at a distance along the piece and the direction of travel there (radians from the X axis).</summary>
+        public Point2d PointAt(double distance, out double direction)
+        {
+            if (!IsArc)
+            {
+                direction = A.GetVectorTo(B).Angle;
+                return A + A.GetVectorTo(B).GetNormal() * distance;
+            }
+            var c = Center;
+            double sign = Math.Sign(Bulge), start = c.GetVectorTo(A).Angle, at = start + sign * distance / Radius;
+            direction = at + sign * Math.PI / 2;
+            return new Point2d(c.X + Radius * Math.Cos(at), c.Y + Radius * Math.Sin(at));
+        }
+    }
+}

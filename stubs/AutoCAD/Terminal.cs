@@ -73,9 +73,11 @@ namespace StandIn
             {
                 if (Announced.Add(form))
                     Terminal.Write("[" + (form.GetType().Name == "MessageBoxForm" ? "MessageBox" : "Dialog") + ": " + Describe(form) + "]" + Environment.NewLine);
+                // The end of the input or any line but a "!" one closes the form; *cancel* is taken for it.
                 var line = Terminal.Peek();
                 if (line == null || !line.StartsWith("!"))
                 {
+                    if (line == "*cancel*") Terminal.Write(Terminal.ReadLine() + Environment.NewLine);
                     form.Close();
                     return;
                 }
@@ -105,8 +107,11 @@ namespace StandIn
             var value = parts.Length > 2 ? parts[2] : "";
             if (verb == "!file")
             {
-                // A file dialog: its editable box takes the path and its accept button confirms it.
+                // A file dialog: its editable box takes the path and its accept button confirms it,
+                // once the dialog has finished filling its file view as a user would wait for it.
                 var path = line.Substring("!file".Length).Trim();
+                for (var until = DateTime.Now.AddMilliseconds(500); DateTime.Now < until; System.Threading.Thread.Sleep(10))
+                    Application.DoEvents();
                 form.Controls.OfType<ComboBox>().First(c => c.DropDownStyle == ComboBoxStyle.DropDown).Text = path;
                 ((IButtonControl)form.AcceptButton).PerformClick();
                 return;

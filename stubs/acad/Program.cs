@@ -56,6 +56,13 @@ namespace StandIn
         /// <summary>NETLOAD: Initialize, then the commands of the CommandClass types, else of all public types.</summary>
         private static void Load(string path)
         {
+            // An assembly that a plug-in asks for by another version is taken from the plug-in's folder, as a binding redirect would.
+            var folder = Path.GetDirectoryName(path);
+            AppDomain.CurrentDomain.AssemblyResolve += (sender, e) =>
+            {
+                var file = Path.Combine(folder, new AssemblyName(e.Name).Name + ".dll");
+                return File.Exists(file) ? Assembly.LoadFrom(file) : null;
+            };
             var assembly = Assembly.LoadFrom(path);
             Plugins.Add(assembly);
             var types = assembly.GetTypes();

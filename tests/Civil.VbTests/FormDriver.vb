@@ -1,3 +1,6 @@
+' The forms of one process share its message loop and its list of open forms: one test at a time.
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
 ''' <summary>Shows a real form, fills its controls by name and presses its buttons; closes the message boxes that a click opens and keeps their texts.</summary>
 Public Class FormDriver
     Implements IDisposable

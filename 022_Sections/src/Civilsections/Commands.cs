@@ -289,14 +289,13 @@ namespace Civilsections
                                 //convert offset and stations to east north
                                 AlignObj.PointLocation(val1, val2, ref XVAL, ref YVAL);
                                 Point3d p3d = new Point3d(XVAL, YVAL, val3);
-                                ObjectId ADDID = coPointColObj.Add(p3d, "Sampled By File", true);
+                                ObjectId ADDID = coPointColObj.Add(p3d, "Sampled By File" + AlignObj.Name.ToString(), true);
                             }
                             //point group query time
                             StandardPointGroupQuery cogoQuery = new StandardPointGroupQuery();
                             // The query matches raw descriptions equal to "Sampled By File" plus
-                            // the alignment name, while points are added with just "Sampled By
-                            // File", so the group only picks up points whose description matches
-                            // that full text.
+                            // the alignment name, the description the points above are added with,
+                            // so the group holds this alignment's sampled points.
                             cogoQuery.IncludeRawDescriptions = "Sampled By File" + AlignObj.Name.ToString();
                             PointGroup pointGroup1 = TESTID.GetObject(OpenMode.ForWrite) as PointGroup;
                             pointGroup1.SetQuery(cogoQuery);
