@@ -359,7 +359,7 @@ namespace Autodesk.AutoCAD.DatabaseServices
         internal override void Exchange(DrawingRecord r) => Name = r.Text("name", Name);
     }
 
-    public abstract class SymbolTable : DBObject, IEnumerable
+    public abstract class SymbolTable : DBObject, IEnumerable<ObjectId>
     {
         private readonly List<SymbolTableRecord> records = new List<SymbolTableRecord>();
 
@@ -388,7 +388,8 @@ namespace Autodesk.AutoCAD.DatabaseServices
 
         internal IEnumerable<SymbolTableRecord> Records => records.Where(r => !r.IsErased);
 
-        public IEnumerator GetEnumerator() => Records.Select(r => r.ObjectId).ToList().GetEnumerator();
+        public IEnumerator<ObjectId> GetEnumerator() => Records.Select(r => r.ObjectId).ToList().GetEnumerator();
+        IEnumerator IEnumerable.GetEnumerator() => GetEnumerator();
     }
 
     public class BlockTable : SymbolTable { }
@@ -407,7 +408,7 @@ namespace Autodesk.AutoCAD.DatabaseServices
         }
     }
 
-    public class BlockTableRecord : SymbolTableRecord, IEnumerable
+    public class BlockTableRecord : SymbolTableRecord, IEnumerable<ObjectId>
     {
         public const string ModelSpace = "*Model_Space";
         public const string PaperSpace = "*Paper_Space";
@@ -426,6 +427,7 @@ namespace Autodesk.AutoCAD.DatabaseServices
 
         internal IEnumerable<Entity> Entities => entities.Where(e => !e.IsErased);
 
-        public IEnumerator GetEnumerator() => Entities.Select(e => e.ObjectId).ToList().GetEnumerator();
+        public IEnumerator<ObjectId> GetEnumerator() => Entities.Select(e => e.ObjectId).ToList().GetEnumerator();
+        IEnumerator IEnumerable.GetEnumerator() => GetEnumerator();
     }
 }

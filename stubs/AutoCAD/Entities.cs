@@ -65,10 +65,10 @@ namespace Autodesk.AutoCAD.DatabaseServices
     }
 
     /// <summary>A solid made by sweeping a closed profile (its area and perimeter) along a path of points.</summary>
-    public class Solid3d : Entity
+    public partial class Solid3d : Entity
     {
-        private double profileArea, profilePerimeter;
-        private Point3d[] path = new Point3d[0];
+        internal double profileArea, profilePerimeter;
+        internal Point3d[] path = new Point3d[0];
 
         private double PathLength => path.Zip(path.Skip(1), (a, b) => a.DistanceTo(b)).Sum();
 

@@ -27,6 +27,19 @@ namespace Civil.Tests
 
         public static string Get(this DrawingRecord record, string key) => record.Text(key, null);
 
+        /// <summary>Opens a drawing file in this process as the active document, for code that runs without the host.</summary>
+        public static Database Open(string drawing)
+        {
+            var db = new Database();
+            DrawingFile.Load(db, drawing);
+            Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument = new Autodesk.AutoCAD.ApplicationServices.Document(db, drawing);
+            return db;
+        }
+
+        /// <summary>The objects of an open drawing of the given kind, as LIST prints them.</summary>
+        public static List<DrawingRecord> Listed(Database db, string kind) =>
+            DrawingFile.Contents(db).Select(DrawingFile.Describe).Where(l => l.StartsWith(kind + " ")).Select(DrawingRecord.Parse).ToList();
+
         public static string Example(string name) => Path.Combine(Root, "examples", name);
 
         public static string NewFolder() => Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())).FullName;
