@@ -60,6 +60,7 @@ namespace Autodesk.AutoCAD.DatabaseServices
 
         public Database Database { get; internal set; }
         public ObjectId ObjectId => Database == null ? ObjectId.Null : new ObjectId(this);
+        public ObjectId Id => ObjectId;
         public Handle Handle => new Handle(HandleValue);
         public bool IsErased { get; private set; }
         public ObjectId OwnerId { get; internal set; }

@@ -160,7 +160,7 @@ namespace Autodesk.AutoCAD.DatabaseServices
 
         /// <summary>The objects that a drawing file holds: named layers, blocks and applications, then every other object.</summary>
         public static IEnumerable<DBObject> Contents(Database db) =>
-            db.Objects.Where(o => !(o is SymbolTable) && !(o is SymbolTableRecord r && (r.Name == "0" || r.Name == "ACAD" || r.Name.StartsWith("*"))) && !(o is Entity e && e.OwnerId.IsNull));
+            db.Objects.Where(o => !(o is SymbolTable) && !(o is SymbolTableRecord r && (r.Name == "0" || r.Name == "ACAD" || r.Name.StartsWith("*"))) && !(o is PolylineVertex3d));
 
         public static void Save(Database db, string path)
         {

@@ -65,8 +65,11 @@ namespace StandIn
             };
             var assembly = Assembly.LoadFrom(path);
             Plugins.Add(assembly);
-            var types = assembly.GetTypes();
-            foreach (var type in types.Where(t => typeof(IExtensionApplication).IsAssignableFrom(t) && !t.IsAbstract))
+            // Types and methods that need what this machine lacks (WPF) are passed over; the rest load.
+            Type[] types;
+            try { types = assembly.GetTypes(); }
+            catch (ReflectionTypeLoadException e) { types = e.Types.Where(t => t != null).ToArray(); }
+            foreach (var type in types.Where(t => Loads(() => typeof(IExtensionApplication).IsAssignableFrom(t) && !t.IsAbstract, false)))
             {
                 var app = (IExtensionApplication)Activator.CreateInstance(type);
                 app.Initialize();
@@ -74,9 +77,17 @@ namespace StandIn
             }
             var classes = assembly.GetCustomAttributes<CommandClassAttribute>().Select(a => a.Type).ToList();
             foreach (var type in classes.Count > 0 ? classes : types.Where(t => t.IsPublic))
-                foreach (var method in type.GetMethods(BindingFlags.Public | BindingFlags.Instance | BindingFlags.Static))
-                    foreach (var command in method.GetCustomAttributes<CommandMethodAttribute>())
-                        Commands[command.GlobalName] = method;
+                foreach (var method in Loads(() => type.GetMethods(BindingFlags.Public | BindingFlags.Instance | BindingFlags.Static), new MethodInfo[0]))
+                    if (Loads(() => method.IsDefined(typeof(CommandMethodAttribute)), false))
+                        foreach (var command in method.GetCustomAttributes<CommandMethodAttribute>())
+                            Commands[command.GlobalName] = method;
+        }
+
+        private static T Loads<T>(Func<T> get, T otherwise)
+        {
+            try { return get(); }
+            catch (TypeLoadException) { return otherwise; }
+            catch (FileNotFoundException) { return otherwise; }
         }
 
         private static void Run(string line)

@@ -95,12 +95,15 @@ namespace Rendarex.TelriTec.Reports.Core.Runtime
         {
             var ed = Application.DocumentManager.MdiActiveDocument.Editor;
 
-            // Alignments are collected here but nothing uses the list, and no window is opened.
+            // Corridors, alignments and mass haul views come from the current space; the sample line
+            // groups are the alignments', each with its materials and its mass haul views.
             var result = RunTransaction<Entity>(Application.DocumentManager.MdiActiveDocument, (doc, tr) =>
             {
                 var currentSpace = doc.Database.CurrentSpaceId.GetObject(OpenMode.ForRead) as BlockTableRecord;
 
                 var alignments = new List<EntityNameItem>();
+                var corridors = new List<EntityNameItem>();
+                var massHaulViews = new List<MassHaulView>();
 
                 foreach (ObjectId id in currentSpace)
                 {
@@ -112,7 +115,28 @@ namespace Rendarex.TelriTec.Reports.Core.Runtime
                             Entity = entity as Alignment,
                             Name = (entity as Alignment).Name,
                         });
+                    else if (entity is Corridor corridor)
+                        corridors.Add(new EntityNameItem() { Entity = corridor, Name = corridor.Name });
+                    else if (entity is MassHaulView view)
+                        massHaulViews.Add(view);
                 }
+
+                var sampleLineGroups = new List<EntityNameItem>();
+                var materials = new Dictionary<ObjectId, string[]>();
+                var massHauls = new Dictionary<ObjectId, EntityNameItem[]>();
+                foreach (var alignment in alignments)
+                    foreach (ObjectId groupId in (alignment.Entity as Alignment).GetSampleLineGroupIds())
+                    {
+                        var group = groupId.GetObject(OpenMode.ForRead) as SampleLineGroup;
+                        sampleLineGroups.Add(new EntityNameItem() { Entity = group, Name = group.Name });
+                        materials[groupId] = group.MaterialNames;
+                        massHauls[groupId] = massHaulViews.Where(v => v.SampleLineGroupId == groupId)
+                            .Select(v => new EntityNameItem() { Entity = v, Name = v.Name }).ToArray();
+                    }
+
+                var window = new EarthCubicationRowView(corridors, alignments.OrderBy(x => x.Name), sampleLineGroups, materials, massHauls);
+
+                window.ShowDialog();
 
                 return null;
             });
@@ -169,8 +193,8 @@ namespace Rendarex.TelriTec.Reports.Core.Runtime
 
         /// <summary>
         /// Builds a JSON object from an object's public properties, limited to three levels.
-        /// Strings, ints and doubles become named values; any other value is handed to a recursive
-        /// call. Any property whose getter or insertion throws is skipped silently, so the result
+        /// Strings, ints and doubles become named values; any other value is walked one level
+        /// deeper and added as an object under the property's name. Any property whose getter or insertion throws is skipped silently, so the result
         /// may be partial.
         /// </summary>
         public static JObject GetProperties(JObject jObj, object data, int depth = 0)
@@ -195,7 +219,7 @@ namespace Rendarex.TelriTec.Reports.Core.Runtime
                         else if (property is double)
                             jObj.Add(prop.Name, (double)property);
                         else
-                            jObj.Add(GetProperties(null, prop, depth++));
+                            jObj.Add(prop.Name, GetProperties(null, property, depth + 1));
                     }
                     catch (Exception)
                     {

@@ -1,13 +1,7 @@
 using Microsoft.Win32;
-using Rendarex.TelriTec.Reports.Core.Config;
 using Rendarex.TelriTec.Reports.Core.Controller;
-using Rendarex.TelriTec.Reports.Core.DataAccess.Creator;
-using Rendarex.TelriTec.Reports.Core.DataAccess.Model;
-using Rendarex.TelriTec.Reports.Core.DataAccess.Repository;
 using Rendarex.TelriTec.Reports.Core.Model;
 using Rendarex.TelriTec.Reports.Core.Properties;
-using Rendarex.TelriTec.Reports.Core.Repository;
-using Rendarex.TelriTec.Reports.Core.View.UICommands;
 using Rendarex.TelriTec.Reports.Core.View.UIController;
 using Rendarex.TelriTec.Reports.Core.View.Utils;
 using Newtonsoft.Json;

@@ -5,6 +5,7 @@ namespace Rendarex.TelriTec.Reports.Core.View.Windows {
     using Controller;
     using Assets;
     using Controls;
+    using Utils;
     using System;
     using System.Collections.Generic;
     using System.IO;

@@ -3,6 +3,7 @@ namespace Rendarex.TelriTec.Reports.Core.View.Windows {
     using Autodesk.AutoCAD.DatabaseServices;
     using Autodesk.Civil.DatabaseServices;
     using Controller;
+    using Controller.CivilObjects;
     using Controller.Reports;
     using Controller.Reports.CL;
     using MahApps.Metro.Controls;

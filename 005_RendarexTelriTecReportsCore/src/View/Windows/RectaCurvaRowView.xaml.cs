@@ -1,6 +1,7 @@
 namespace Rendarex.TelriTec.Reports.Core.View.Windows {
     using Assets;
     using Controller;
+    using Controller.CivilObjects;
     using Controller.Reports;
     using Controller.Reports.CL;
     using MahApps.Metro.Controls;

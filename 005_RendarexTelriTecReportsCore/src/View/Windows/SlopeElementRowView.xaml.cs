@@ -59,7 +59,7 @@ namespace Rendarex.TelriTec.Reports.Core.View.Windows
                 if (listOfProfiles.SelectedIndex != -1)
                 {
                     builder.CreateReport((listOfProfiles.SelectedItem as EntityNameItem).Entity);
-                    string res = builder.Save(out string msg, out string pth);
+                    bool res = builder.Save(out string msg, out string pth);
                     await ReportUtils.ShowReportResult(this, res, msg, pth);
                 }
                 else
