@@ -4,9 +4,9 @@ using Rendarex.SelneLor.Model;
 namespace Rendarex.SelneLor.Civil.Model
 {
     /// <summary>
-    /// Adds nothing yet to SelectionOptions.
+    /// Takes the polyline pick of CCSelectionOptions and adds nothing to it yet.
     /// </summary>
-    public class CCCivSelectionOptions : SelectionOptions
+    public class CCCivSelectionOptions : Rendarex.SelneLor.Model.CC.CCSelectionOptions
     {
         public CCCivSelectionOptions()
         {

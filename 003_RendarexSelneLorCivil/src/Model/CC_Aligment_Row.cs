@@ -43,7 +43,7 @@ namespace Rendarex.SelneLor.Civil.Model
 		#endregion
 
 		#region Métodos
-		private void ExtractFromLineSegment(Point2d p0, Point2d pn)
+		internal void ExtractFromLineSegment(Point2d p0, Point2d pn)
 		{
 			var lineSegment = new LineSegment2d(p0, pn);
 			var angle = lineSegment.Direction.Angle;
