@@ -66,7 +66,6 @@ namespace Autodesk.AutoCAD.DatabaseServices
         public ObjectId OwnerId { get; internal set; }
 
         public void UpgradeOpen() => Database?.TransactionManager.RecordWrite(this);
-        public void DowngradeOpen() { }
 
         public void Erase() => Erase(true);
         public void Erase(bool erasing)
@@ -268,7 +267,6 @@ namespace Autodesk.AutoCAD.DatabaseServices
             return tr;
         }
 
-        public Transaction TopTransaction => Top;
         internal Transaction Top => open.Count > 0 ? open.Peek() : null;
 
         internal void Pop(Transaction tr)
@@ -423,8 +421,6 @@ namespace Autodesk.AutoCAD.DatabaseServices
             Database.TransactionManager.RecordUndo(() => entities.Remove(entity));
             return id;
         }
-
-        public bool IsLayout => Name == ModelSpace || Name == PaperSpace;
 
         internal IEnumerable<Entity> Entities => entities.Where(e => !e.IsErased);
 

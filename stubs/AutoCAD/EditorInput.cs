@@ -43,13 +43,12 @@ namespace Autodesk.AutoCAD.EditorInput
     {
         public PromptPointOptions(string message) : base(message) { }
         public Point3d BasePoint { get; set; }
-        public bool UseBasePoint { get; set; }
         public bool UseDashedLine { get; set; }
     }
 
     public class PromptCornerOptions : PromptPointOptions
     {
-        public PromptCornerOptions(string message, Point3d basePoint) : base(message) { BasePoint = basePoint; UseBasePoint = true; }
+        public PromptCornerOptions(string message, Point3d basePoint) : base(message) { BasePoint = basePoint; }
     }
 
     public class PromptDoubleOptions : PromptOptions
@@ -97,7 +96,6 @@ namespace Autodesk.AutoCAD.EditorInput
     public class PromptEntityResult : PromptResult
     {
         public ObjectId ObjectId { get; internal set; }
-        public Point3d PickedPoint { get; internal set; }
     }
 
     public class SelectedObject
@@ -112,7 +110,6 @@ namespace Autodesk.AutoCAD.EditorInput
         internal SelectionSet(IEnumerable<ObjectId> ids) { items = ids.Select(id => new SelectedObject(id)).ToList(); }
         public int Count => items.Count;
         public SelectedObject this[int index] => items[index];
-        public ObjectId[] GetObjectIds() => items.Select(i => i.ObjectId).ToArray();
         public IEnumerator GetEnumerator() => items.GetEnumerator();
     }
 

@@ -34,7 +34,6 @@ namespace Autodesk.AutoCAD.DatabaseServices
         public Point2d GetPoint2dAt(int index) => points[index];
         public Point3d GetPoint3dAt(int index) => new Point3d(points[index].X, points[index].Y, Elevation);
         public double GetBulgeAt(int index) => bulges[index];
-        public void SetBulgeAt(int index, double bulge) => bulges[index] = bulge;
 
         private int SegmentCount => Closed ? points.Count : Math.Max(points.Count - 1, 0);
 
@@ -186,7 +185,6 @@ namespace Autodesk.AutoCAD.DatabaseServices
         public RowsCollection Rows { get; private set; } = new RowsCollection();
         public ColumnsCollection Columns { get; private set; } = new ColumnsCollection();
         public CellCollection Cells { get; private set; }
-        public IEnumerable<CellRange> MergedCells => merged;
 
         public void SetSize(int rows, int columns)
         {
