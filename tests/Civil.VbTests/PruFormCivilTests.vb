@@ -22,6 +22,17 @@ Public Class PruFormCivilTests
     End Sub
 
     <Fact>
+    Public Sub Actualizar_WithChordStationingPutsPTByTheChordRatio()
+        Using driver = NewDriver()
+            driver.Find(Of RadioButton)("rbCadeCuerdas").Checked = True
+            driver.Click("buActualiza")
+            ' 25/3.5 stations of 20 m, each scaled by 2·sin(1.75°)/3.5° = 0.99984: 142.835 past PC at 9927.416.
+            Assert.Equal(" 10 + 70.251", driver.GetText("tbPTCade"))
+            Assert.Equal(142.86, Val(driver.GetText("tbLonCurva")), 2)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub CSV_WritesOneRowPerStakeOutStation()
         Dim folder = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())).FullName
         Using driver = NewDriver()
