@@ -137,16 +137,13 @@ namespace Autodesk.AutoCAD.DatabaseServices
             var text = r.Text("xdata", r.Reading || XData == null ? null
                 : string.Join(";", XData.AsArray().Select(v => v.TypeCode + ":" + Convert.ToString(v.Value, inv))));
             if (!r.Reading || text == null) return;
-            string app = null;
-            foreach (var item in text.Split(';'))
+            XData = new ResultBuffer(text.Split(';').Select(item =>
             {
-                int colon = item.IndexOf(':');
-                int code = int.Parse(item.Substring(0, colon));
+                int colon = item.IndexOf(':'), code = int.Parse(item.Substring(0, colon));
                 var value = item.Substring(colon + 1);
-                if (code == (int)DxfCode.ExtendedDataRegAppName) xdata[app = value] = new List<TypedValue>();
-                else xdata[app].Add(new TypedValue(code, code >= 1040 && code < 1060 ? double.Parse(value, inv)
-                    : code >= 1060 && code < 1072 ? (object)int.Parse(value, inv) : value));
-            }
+                return new TypedValue(code, code >= 1040 && code < 1060 ? double.Parse(value, inv)
+                    : code >= 1060 && code < 1072 ? (object)int.Parse(value, inv) : value);
+            }).ToArray());
         }
 
         /// <summary>Gives the copy its own lists and arrays, so that changing one leaves the other as it was.</summary>
@@ -185,7 +182,7 @@ namespace Autodesk.AutoCAD.DatabaseServices
 
     public enum DxfCode
     {
-        Text = 1, ExtendedDataRegAppName = 1001, ExtendedDataAsciiString = 1000, ExtendedDataReal = 1040, ExtendedDataInteger32 = 1071
+        ExtendedDataRegAppName = 1001, ExtendedDataAsciiString = 1000
     }
 
     public struct TypedValue

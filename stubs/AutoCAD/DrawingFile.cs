@@ -73,13 +73,20 @@ namespace Autodesk.AutoCAD.DatabaseServices
 
         public Point3d Point(string key, Point3d value) => ParsePoint(Text(key, FormatPoint(value)));
 
+        /// <summary>Vertices with their bulges, written "x,y,bulge" joined by ';'.</summary>
+        public List<(Point2d Point, double Bulge)> BulgeVertices(string key, IList<Point2d> points, IList<double> bulges) =>
+            List(key, points.Select((p, i) => (p, bulges[i])).ToArray(),
+                v => Format(v.Item1.X) + "," + Format(v.Item1.Y) + "," + Format(v.Item2),
+                p => (new Point2d(ParseNumber(p[0]), ParseNumber(p[1])), p.Length > 2 ? ParseNumber(p[2]) : 0)).ToList();
+
         /// <summary>Another object of the drawing, by its handle.</summary>
         public ObjectId Reference(string key, ObjectId value)
         {
             var text = Text(key, Reading || value.IsNull ? null : value.Handle.ToString());
-            if (!Reading || text == null) return value;
-            return Database.GetObjectId(false, new Handle(long.Parse(text, NumberStyles.HexNumber)), 0);
+            return !Reading || text == null ? value : ByHandle(text);
         }
+
+        public ObjectId ByHandle(string handle) => Database.GetObjectId(false, new Handle(long.Parse(handle, NumberStyles.HexNumber)), 0);
 
         public T[] List<T>(string key, T[] items, Func<T, string> write, Func<string[], T> read)
         {

@@ -170,6 +170,14 @@ namespace Autodesk.AutoCAD.EditorInput
             return true;
         }
 
+        /// <summary>The entity of the drawing with the given handle.</summary>
+        private bool TryPick(string handle, out ObjectId id)
+        {
+            id = ObjectId.Null;
+            return long.TryParse(handle, NumberStyles.HexNumber, CultureInfo.InvariantCulture, out var value)
+                && document.Database.TryGetObjectId(new Handle(value), out id) && id.Target is Entity;
+        }
+
         public PromptPointResult GetPoint(string message) => GetPoint(new PromptPointOptions(message));
 
         public PromptPointResult GetPoint(PromptPointOptions options)
@@ -222,10 +230,7 @@ namespace Autodesk.AutoCAD.EditorInput
             var result = new PromptEntityResult();
             return Ask(options, result, answer =>
             {
-                var handle = answer.Split(' ')[0];
-                if (!long.TryParse(handle, NumberStyles.HexNumber, CultureInfo.InvariantCulture, out var value)
-                    || !document.Database.TryGetObjectId(new Handle(value), out var id) || !(id.Target is Entity))
-                    return "*Invalid selection*";
+                if (!TryPick(answer.Split(' ')[0], out var id)) return "*Invalid selection*";
                 if (!options.Allows(id.Target)) return options.RejectMessage.TrimStart('\n');
                 result.ObjectId = id;
                 return null;
@@ -243,9 +248,7 @@ namespace Autodesk.AutoCAD.EditorInput
                 var ids = new List<ObjectId>();
                 foreach (var handle in answer.Split(new[] { ' ' }, StringSplitOptions.RemoveEmptyEntries))
                 {
-                    if (!long.TryParse(handle, NumberStyles.HexNumber, CultureInfo.InvariantCulture, out var value)
-                        || !document.Database.TryGetObjectId(new Handle(value), out var id) || !(id.Target is Entity))
-                        return "*Invalid selection* " + handle;
+                    if (!TryPick(handle, out var id)) return "*Invalid selection* " + handle;
                     if (options.AllowDuplicates || !ids.Contains(id)) ids.Add(id);
                 }
                 result.Value = new SelectionSet(ids);

@@ -80,11 +80,9 @@ namespace Autodesk.AutoCAD.DatabaseServices
             base.Exchange(r);
             Closed = r.Flag("closed", Closed);
             Elevation = r.Number("elevation", Elevation);
-            var vertices = r.List("vertices", points.Select((p, i) => Tuple.Create(p, bulges[i])).ToArray(),
-                v => DrawingRecord.Format(v.Item1.X) + "," + DrawingRecord.Format(v.Item1.Y) + "," + DrawingRecord.Format(v.Item2),
-                p => Tuple.Create(new Point2d(DrawingRecord.ParseNumber(p[0]), DrawingRecord.ParseNumber(p[1])), p.Length > 2 ? DrawingRecord.ParseNumber(p[2]) : 0));
-            points = vertices.Select(v => v.Item1).ToList();
-            bulges = vertices.Select(v => v.Item2).ToList();
+            var vertices = r.BulgeVertices("vertices", points, bulges);
+            points = vertices.Select(v => v.Point).ToList();
+            bulges = vertices.Select(v => v.Bulge).ToList();
         }
     }
 

@@ -206,6 +206,21 @@ namespace Autodesk.AutoCAD.Geometry
         /// <summary>Area between the chord and the arc, signed as the bulge.</summary>
         public double SegmentArea => IsArc ? Math.Sign(Bulge) * Radius * Radius / 2 * (Angle - Math.Sin(Angle)) : 0;
 
+        /// <summary>The piece of a chain that a distance along it falls on (the last one past the chain's end), and the distance along that piece.</summary>
+        public static int Find(IList<BulgeSegment> pieces, double distance, out double along)
+        {
+            for (int i = 0; i < pieces.Count; i++)
+            {
+                if (distance <= pieces[i].Length + 1e-9 || i == pieces.Count - 1)
+                {
+                    along = Math.Min(distance, pieces[i].Length);
+                    return i;
+                }
+                distance -= pieces[i].Length;
+            }
+            throw new InvalidOperationException("The path has no pieces.");
+        }
+
         /// <summary>The point at a distance along the piece and the direction of travel there (radians from the X axis).</summary>
         public Point2d PointAt(double distance, out double direction)
         {

@@ -126,13 +126,14 @@ namespace StandIn
             }
             else if (verb == "!set")
             {
+                bool on = value == "1" || value.Equals("true", StringComparison.OrdinalIgnoreCase);
                 switch (control)
                 {
                     case NumericUpDown numeric: numeric.Value = decimal.Parse(value, System.Globalization.CultureInfo.InvariantCulture); break;
                     case ComboBox combo: combo.SelectedIndex = int.Parse(value); break;
                     case ListBox list: list.SelectedIndex = int.Parse(value); break;
-                    case CheckBox check: check.Checked = value == "1" || value.Equals("true", StringComparison.OrdinalIgnoreCase); break;
-                    case RadioButton radio: radio.Checked = value == "1" || value.Equals("true", StringComparison.OrdinalIgnoreCase); break;
+                    case CheckBox check: check.Checked = on; break;
+                    case RadioButton radio: radio.Checked = on; break;
                     default: control.Text = value; break;
                 }
             }

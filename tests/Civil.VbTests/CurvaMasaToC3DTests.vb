@@ -1,6 +1,6 @@
 Public Class CurvaMasaToC3DTests
 
-    Private ReadOnly Folder As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())).FullName
+    Private ReadOnly Folder As String = FormDriver.NewFolder()
 
     Private Function WriteBinary(name As String, write As Action(Of BinaryWriter)) As String
         Dim file = Path.Combine(Folder, name)

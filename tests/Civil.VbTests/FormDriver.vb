@@ -9,6 +9,10 @@ Public Class FormDriver
     Public ReadOnly Messages As New List(Of String)
     Private WithEvents Closer As New Timer With {.Interval = 50}
 
+    Public Shared Function NewFolder() As String
+        Return Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())).FullName
+    End Function
+
     Public Sub New(form As Form)
         Me.Form = form
         form.Show()

@@ -34,7 +34,7 @@ Public Class PruFormCivilTests
 
     <Fact>
     Public Sub CSV_WritesOneRowPerStakeOutStation()
-        Dim folder = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())).FullName
+        Dim folder = FormDriver.NewFolder()
         Using driver = NewDriver()
             driver.SetText("tbDirTra", folder)
             driver.Click("buCSV")
@@ -50,7 +50,7 @@ Public Class PruFormCivilTests
 
     <Fact>
     Public Sub DXF_WritesTheStationsLinesArcAndTexts()
-        Dim folder = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())).FullName
+        Dim folder = FormDriver.NewFolder()
         Using driver = NewDriver()
             driver.SetText("tbDirTra", folder)
             driver.Click("buDXF")

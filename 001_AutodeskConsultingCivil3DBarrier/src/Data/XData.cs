@@ -16,6 +16,10 @@ namespace Autodesk.Consulting.Civil3D.Barriers.Data
 
         private static Database Db => HostApplicationServices.WorkingDatabase;
 
+        /// <summary>The values the object keeps under this application, without its name.</summary>
+        private static List<TypedValue> Values(DBObject obj) =>
+            obj.GetXDataForApplication(XDataAppName)?.AsArray().Skip(1).ToList() ?? new List<TypedValue>();
+
         private static TypedValue Text(string text) => new TypedValue((int)DxfCode.ExtendedDataAsciiString, text);
 
         /// <summary>Registers the application in the drawing when it lacks it.</summary>
@@ -36,7 +40,7 @@ namespace Autodesk.Consulting.Civil3D.Barriers.Data
             {
                 RegisterApplication(tr, XDataAppName);
                 var target = tr.GetObject(obj.ObjectId, OpenMode.ForWrite);
-                var values = target.GetXDataForApplication(XDataAppName)?.AsArray().Skip(1).ToList() ?? new List<TypedValue>();
+                var values = Values(target);
                 int at = 0;
                 while (at + 1 < values.Count && (string)values[at].Value != key) at += 2;
                 if (at + 1 < values.Count) values[at + 1] = Text(Convert.ToString(value));
@@ -51,7 +55,7 @@ namespace Autodesk.Consulting.Civil3D.Barriers.Data
         /// <summary>The value text kept after the key, or null when the object holds no such key.</summary>
         public static string ExtractXDataFromDbObject(string key, DBObject obj)
         {
-            var values = obj.GetXDataForApplication(XDataAppName)?.AsArray().Skip(1).ToList() ?? new List<TypedValue>();
+            var values = Values(obj);
             for (int i = 0; i + 1 < values.Count; i += 2)
                 if ((string)values[i].Value == key) return (string)values[i + 1].Value;
             return null;
