@@ -905,7 +905,7 @@ Public Class Form1
 
 
     Private Sub buSalir_Click(sender As Object, e As EventArgs) Handles buSalir.Click
-        Me.Hide()
+        Me.Close()
     End Sub
 
     ' Funciones Basicas

@@ -64,14 +64,24 @@ namespace Autodesk.AutoCAD.DatabaseServices
             return value;
         }
 
-        public double Number(string key, double value) =>
-            double.Parse(Text(key, Reading ? value.ToString("R", Inv) : Format(value)), Inv);
+        /// <summary>Reads the value, or writes it and gives it back as it was: only the file's text is rounded.</summary>
+        public double Number(string key, double value)
+        {
+            if (Reading) return Has(key) ? ParseNumber(values[key]) : value;
+            Text(key, Format(value));
+            return value;
+        }
 
         public int Integer(string key, int value) => (int)Number(key, value);
 
         public bool Flag(string key, bool value) => Text(key, value ? "1" : "0") == "1";
 
-        public Point3d Point(string key, Point3d value) => ParsePoint(Text(key, FormatPoint(value)));
+        public Point3d Point(string key, Point3d value)
+        {
+            if (Reading) return Has(key) ? ParsePoint(values[key]) : value;
+            Text(key, FormatPoint(value));
+            return value;
+        }
 
         /// <summary>Vertices with their bulges, written "x,y,bulge" joined by ';'.</summary>
         public List<(Point2d Point, double Bulge)> BulgeVertices(string key, IList<Point2d> points, IList<double> bulges) =>

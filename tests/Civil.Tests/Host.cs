@@ -20,10 +20,13 @@ namespace Civil.Tests
             return dir;
         }
 
+        /// <summary>The lines that the last LIST of the output printed, up to the blank line after them.</summary>
+        public static string[] Listed(string output) =>
+            output.Substring(output.LastIndexOf("Command: LIST")).Split('\n').Skip(1).TakeWhile(l => l.Length > 0).ToArray();
+
         /// <summary>The objects that the last LIST of the output printed, of the given kind.</summary>
         public static List<DrawingRecord> Listed(string output, string kind) =>
-            output.Substring(output.LastIndexOf("Command: LIST")).Split('\n').Skip(1)
-                .Where(l => l.StartsWith(kind + " ")).Select(DrawingRecord.Parse).ToList();
+            Listed(output).Where(l => l.StartsWith(kind + " ")).Select(DrawingRecord.Parse).ToList();
 
         public static string Get(this DrawingRecord record, string key) => record.Text(key, null);
 

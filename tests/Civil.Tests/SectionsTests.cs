@@ -35,7 +35,9 @@ namespace Civil.Tests
         public void Exportsec2xyzoffsta_WritesAxisAndSidePointsWithCoordinates()
         {
             var file = NewFile("xyz.txt");
-            var output = Run("Exportsec2xyzoffsta\n!click btnselALG\n300\n!set LSbox2 0\n!click btnSelSecs\n311 310\n!click okbtn\n!file " + file + "\n");
+            // The picked alignment is the drawing's second one.
+            var drawing = Host.Drawing(new[] { "ALIGNMENT handle=290 name=Decoy start=0 vertices=0,0,0;0,500,0" }.Concat(File.ReadAllLines(Host.Example("sections.txt"))).ToArray());
+            var output = Host.Run(drawing, "Exportsec2xyzoffsta\n!click btnselALG\n300\n!set LSbox2 0\n!click btnSelSecs\n311 310\n!click okbtn\n!file " + file + "\n", Plugin);
             Assert.Contains("[Dialog: Sections to XYZ]", output);
             Assert.Equal(new[]
             {
@@ -78,7 +80,7 @@ namespace Civil.Tests
         {
             var before = Run("");
             var output = Run("CreateSectionFromFile\n*cancel*\nCreateSectionFromSTALR\n*cancel*\nExportSection2Chainage\n310\n*cancel*\n");
-            Assert.Equal(before.Substring(before.IndexOf("Command: LIST")), output.Substring(output.IndexOf("Command: LIST")));
+            Assert.Equal(Host.Listed(before), Host.Listed(output));
             Assert.DoesNotContain("Unknown command", output);
         }
     }

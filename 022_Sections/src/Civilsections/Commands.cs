@@ -469,8 +469,8 @@ namespace Civilsections
                     int UPF = 0;
                     PromptSelectionResult PromptSelectionResult24 = null;
                     form1.PFselID(ref UPF, ref UAL, ref PromptSelectionResult24);
-                    // UAL indexes the drawing's alignment list in its current order, so it has to
-                    // match the order the form listed alignments in.
+                    // UAL is the index of the alignment picked in the form in the drawing's
+                    // alignment list.
                     ObjectId AlignIDS = CivilDocument24.GetAlignmentIds()[UAL];
                     Alignment ALIGN1 = Transaction24.GetObject(AlignIDS, OpenMode.ForRead) as Alignment;
 

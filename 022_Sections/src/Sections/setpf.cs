@@ -29,10 +29,10 @@ namespace Sections
         public void PFselID(ref int PFselID, ref int ALselID, ref PromptSelectionResult secress2)
         {
 
-            // Either index is -1 when nothing is selected. comboBox1 only ever holds one
-            // alignment, so ALselID is 0 or -1.
+            // Either index is -1 when nothing is selected. ALselID is the picked alignment's
+            // index in the drawing's alignment list.
             PFselID = LSbox2.SelectedIndex;
-            ALselID = comboBox1.SelectedIndex;
+            ALselID = comboBox1.SelectedIndex < 0 ? -1 : (int)comboBox1.Tag;
 
             secress2 = Secresssss;
 
@@ -88,6 +88,7 @@ namespace Sections
                 {
                     var align = acTrans.GetObject(objId, OpenMode.ForRead) as Autodesk.Civil.DatabaseServices.Alignment;
                     comboBox1.Items.Add(align.Name);
+                    comboBox1.Tag = Civdoc.GetAlignmentIds().IndexOf(objId);
                     comboBox1.SelectedIndex = 0;
 
                     if (align.GetProfileIds() == null) { return; }
