@@ -96,11 +96,11 @@ namespace Rendarex.SelneLor
           var diagonalModel = ptLimInf.DistanceTo(ptLimSup);
           var diagonalPaper = pBottomLeft.DistanceTo(pTopRight);
 
-          // Paper units per model unit. The fixed limits give a model diagonal of about 6640, so a
-          // paper diagonal of 200 gives a factor near 0.03.
+          // Paper units per model unit. A 240 x 160 viewport showing a view 4000 high gives a
+          // factor of 0.04.
           var factor = diagonalPaper / diagonalModel;
 
-          // Default spacing is a tenth of the model width rounded: 5361.144 / 10 gives 536. Start
+          // Default spacing is a tenth of the model width rounded: 6000 / 10 gives 600. Start
           // coordinates default to the lower limit snapped to that spacing.
           if (p.DoubleNumber(out double spacingGrid,
             Notices.SelGridSpace, System.Math.Round(System.Math.Abs(ptLimSup.X - ptLimInf.X) / 10d)) &&
@@ -128,9 +128,11 @@ namespace Rendarex.SelneLor
       out Point3d ptLimInf, out Point3d ptLimSup)
     {
       Editor ed = Application.DocumentManager.MdiActiveDocument.Editor;
-      // The limits are fixed numbers; the viewport argument is not read.
-      ptLimInf = new Point3d(-680.574d, -33.8983d, 0);
-      ptLimSup = new Point3d(4680.57d, 4033.9d, 0);
+      // The window that the viewport shows: its view's centre and height, and the width from the
+      // viewport's own proportions.
+      double halfHeight = viewport.ViewHeight / 2, halfWidth = halfHeight * viewport.Width / viewport.Height;
+      ptLimInf = new Point3d(viewport.ViewCenter.X - halfWidth, viewport.ViewCenter.Y - halfHeight, 0);
+      ptLimSup = new Point3d(viewport.ViewCenter.X + halfWidth, viewport.ViewCenter.Y + halfHeight, 0);
       ed.WriteMessage("\nLimite Inferior y Limite Superior (X):{0:N3}\t{1:N3}",
         System.Math.Round(ptLimInf.X, 3), System.Math.Round(ptLimSup.X, 3));
       ed.WriteMessage("\nLimite Inferior y Limite Superior (Y):{0:N3}\t{1:N3}",

@@ -121,6 +121,9 @@ namespace Autodesk.AutoCAD.DatabaseServices
         public Point3d CenterPoint { get; set; }
         public double Width { get; set; }
         public double Height { get; set; }
+        /// <summary>The centre and height of the model-space window that the viewport shows.</summary>
+        public Point2d ViewCenter { get; set; }
+        public double ViewHeight { get; set; }
 
         internal override IEnumerable<Point3d> BoundingPoints => new[]
         {
@@ -134,6 +137,9 @@ namespace Autodesk.AutoCAD.DatabaseServices
             CenterPoint = r.Point("center", CenterPoint);
             Width = r.Number("width", Width);
             Height = r.Number("height", Height);
+            var viewCenter = r.Point("viewcenter", new Point3d(ViewCenter.X, ViewCenter.Y, 0));
+            ViewCenter = new Point2d(viewCenter.X, viewCenter.Y);
+            ViewHeight = r.Number("viewheight", ViewHeight);
         }
     }
 

@@ -1,4 +1,10 @@
+using System;
+using System.Collections.Generic;
+using System.IO;
 using System.Linq;
+using System.Text.RegularExpressions;
+using Autodesk.AutoCAD.DatabaseServices;
+using Rendarex.SelneLor.Control;
 using Xunit;
 
 namespace Civil.Tests
@@ -28,17 +34,36 @@ namespace Civil.Tests
         }
 
         [Fact]
-        public void RTUTM_CK_DrawsPlusMarksInPaperSpace()
+        public void RTUTM_CK_DrawsPlusMarksInPaperSpaceFromTheViewportsView()
         {
-            var drawing = Host.Drawing("VIEWPORT handle=300 space=paper center=150,100 width=200 height=150", "CURRENT space=paper");
-            // Spacing 500 from start coordinate 1000,2000; the viewport is 200 x 150 paper units.
-            var output = Host.Run(drawing, "RTUTM_CK\n300\n500\n1000\n2000\n2\nLIST\n", Plugin);
-            var texts = Host.Listed(output, "DBTEXT").Select(t => t.Get("text")).ToList();
-            var marks = Host.Listed(output, "LINE");
-            Assert.All(marks, l => Assert.Equal("paper", l.Get("space")));
-            Assert.Equal(2 * texts.Count(t => t.StartsWith("X=")) * texts.Count(t => t.StartsWith("Y=")), marks.Count);
-            Assert.Equal(new[] { "Y= 2,000.00", "X= 1,000.00", "X= 1,500.00" }, texts.Take(3));
-            Assert.Contains(marks, l => l.Get("from") == "49,25,0" && l.Get("to") == "51,25,0");
+            // Viewport 300 shows 6000 x 4000 on 240 x 160 paper (factor 0.04); 301 shows 500 x 500 on 100 x 100 (0.2).
+            var drawing = Host.Drawing(File.ReadAllLines(Host.Example("parcel.txt")).Concat(new[]
+                { "VIEWPORT handle=301 space=paper center=400,100 width=100 height=100 viewcenter=1000,2000 viewheight=500", "CURRENT space=paper" }).ToArray());
+            var output = Host.Run(drawing, "RTUTM_CK\n300\n\n\n\n\nRTUTM_CK\n301\n\n\n\n\nLIST\n", Plugin);
+            // Defaults: spacing a tenth of the view's width, start at its lower-left corner snapped to it, mark size spacing x 0.05 x factor.
+            Assert.Equal(new[] { "600", "349200", "6279600", "1.2", "50", "750", "1750", "0.5" },
+                Regex.Matches(output, "<([0-9.]+)>").Cast<Match>().Select(m => m.Groups[1].Value));
+            // A mark every spacing x factor on paper from the viewport's lower-left corner.
+            var marks = Host.Listed(output, "LINE").Select(l => (From: DrawingRecord.ParsePoint(l.Get("from")), To: DrawingRecord.ParsePoint(l.Get("to"))))
+                .Where(l => l.From.Y == l.To.Y).Select(l => Math.Round((l.From.X + l.To.X) / 2, 6) + "," + l.From.Y);
+            Assert.Equal(Grid(30, 20, 24, 11, 7).Concat(Grid(350, 50, 10, 11, 11)), marks);
+            Assert.Equal(new[] { "Y= 6,279,600.00", "X= 349,200.00", "X= 349,800.00" }, Host.Listed(output, "DBTEXT").Select(t => t.Get("text")).Take(3));
+        }
+
+        private static IEnumerable<string> Grid(double x, double y, double step, int columns, int rows) =>
+            Enumerable.Range(0, rows).SelectMany(j => Enumerable.Range(0, columns).Select(i => (x + i * step) + "," + (y + j * step)));
+
+        [Fact]
+        public void Bearings_KeepTheirQuadrantNextToTheAxes()
+        {
+            // Angles from the X axis: one per quadrant, due north and south, then just before or after 90, 180 and 270.
+            var cases = new[]
+            {
+                (30.0, " N 60°0'0.00'' E "), (120.0, " N 30°0'0.00'' W "), (200.0, " S 70°0'0.00'' W "), (300.0, " S 30°0'0.00'' E "),
+                (90.0, " N 0°0'0.00''   "), (270.0, " S 0°0'0.00''   "),
+                (89.5, " N 0°30'0.00'' E "), (90.5, " N 0°30'0.00'' W "), (180.5, " S 89°30'0.00'' W "), (270.5, " S 0°30'0.00'' E "),
+            };
+            Assert.Equal(cases.Select(c => c.Item2), cases.Select(c => c.Item1.ConvertToGeographicCoordinates()));
         }
 
         public const string Parcel = "200";

@@ -48,9 +48,9 @@ namespace Rendarex.SelneLor.Control
         /// </summary>
         public static string ConvertToGeographicCoordinates( this double degrees )
         {
-            // The quadrant comes from the whole degrees, and the remainder becomes the angle from
-            // the north-south axis; 30 gives N 60 E and 200 gives S 70 W.
-            int intDegrees = (int)degrees;
+            // The quadrant comes from the angle itself, and the remainder becomes the angle from
+            // the north-south axis; 30 gives N 60 E, 200 gives S 70 W and 90.5 gives N 0.5 W.
+            double intDegrees = degrees;
 
             if ( !( intDegrees > 90 ) )
                 degrees = 90 - degrees;
@@ -117,12 +117,12 @@ namespace Rendarex.SelneLor.Control
         /// <summary>
         /// Complete a sample from a INT coordinates and sexagesimal numbers
         /// </summary>
-        public static string ToGeographicCoordinates( this int intDegrees, string sexagesimalDegrees )
+        public static string ToGeographicCoordinates( this double intDegrees, string sexagesimalDegrees )
         {
             string ACAD_Angle = string.Empty;
 
-            // The checks run in order, so the exact 90 and 270 cases overwrite the broader
-            // quadrant labels with a lone N or S.
+            // The checks run in order: only an angle of exactly 90 or 270, a side running due
+            // north or south, ends with a lone N or S.
             if ( intDegrees >= 0 && !( intDegrees > 90 ) )
                 ACAD_Angle = string.Format(" N {0} E ", sexagesimalDegrees); // Y + e E
             
