@@ -22,6 +22,8 @@ namespace StandIn
         [STAThread]
         public static int Main(string[] args)
         {
+            // UTF-8 whatever the locale, so names such as "CUADRO DE CONSTRUCCIÓN" reach the reader intact.
+            Console.InputEncoding = Console.OutputEncoding = new System.Text.UTF8Encoding(false);
             var database = new Database();
             string name = "Drawing1.dwg";
             var plugins = new List<string>();
