@@ -65,23 +65,20 @@ namespace Autodesk.AutoCAD.DatabaseServices
         }
 
         /// <summary>Reads the value, or writes it and gives it back as it was: only the file's text is rounded.</summary>
-        public double Number(string key, double value)
+        private T Value<T>(string key, T value, Func<T, string> write, Func<string, T> read)
         {
-            if (Reading) return Has(key) ? ParseNumber(values[key]) : value;
-            Text(key, Format(value));
+            if (Reading) return Has(key) ? read(values[key]) : value;
+            Text(key, write(value));
             return value;
         }
+
+        public double Number(string key, double value) => Value(key, value, Format, ParseNumber);
 
         public int Integer(string key, int value) => (int)Number(key, value);
 
         public bool Flag(string key, bool value) => Text(key, value ? "1" : "0") == "1";
 
-        public Point3d Point(string key, Point3d value)
-        {
-            if (Reading) return Has(key) ? ParsePoint(values[key]) : value;
-            Text(key, FormatPoint(value));
-            return value;
-        }
+        public Point3d Point(string key, Point3d value) => Value(key, value, FormatPoint, ParsePoint);
 
         /// <summary>Vertices with their bulges, written "x,y,bulge" joined by ';'.</summary>
         public List<(Point2d Point, double Bulge)> BulgeVertices(string key, IList<Point2d> points, IList<double> bulges) =>
