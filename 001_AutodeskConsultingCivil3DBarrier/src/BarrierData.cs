@@ -40,6 +40,7 @@ namespace Autodesk.Consulting.Civil3D.Barriers
                 barrier.TerminalLead = XData.ExtractXDataFromDbObject("TerminalLead:", alignment);
                 barrier.TerminalTrail = XData.ExtractXDataFromDbObject("TerminalTrail:", alignment);
                 barrier.Layer = XData.ExtractXDataFromDbObject("Layer:", alignment);
+                barrier.FlipProfile = Convert.ToBoolean(XData.ExtractXDataFromDbObject("FlipProfile:", alignment));
             }
             else
             {
@@ -301,25 +302,14 @@ namespace Autodesk.Consulting.Civil3D.Barriers
             return ptCol;
         }
         
-        // test for a block reference with the given name in model space
+        // test for a block definition with the given name in the block table
 
     private static bool BlockExists(Database database, string blockName)
     {
       bool exists = false;
       using (Transaction t = database.TransactionManager.StartTransaction())
       {
-        foreach (ObjectId id in (BlockTableRecord)t.GetObject(SymbolUtilityServices.GetBlockModelSpaceId(database), OpenMode.ForRead))
-        {
-          DBObject obj = t.GetObject(id, OpenMode.ForRead);
-
-          if (obj is BlockReference)
-          {
-            if ((obj as BlockReference).Name.ToUpper() == blockName.ToUpper())
-            {
-              return true;
-            }
-          }
-        }
+        exists = ((BlockTable)t.GetObject(database.BlockTableId, OpenMode.ForRead)).Has(blockName);
       }
       return exists;
     }

@@ -44,21 +44,21 @@ namespace Autodesk.Consulting.Civil3D.Barriers
             try
             {
                 using (adoc.LockDocument())
+                using (Transaction tr = adoc.Database.TransactionManager.StartTransaction())
                 {
                     Autodesk.Consulting.Civil3D.Barriers.Data.DataReader dataReader = new Autodesk.Consulting.Civil3D.Barriers.Data.DataReader();
                     Autodesk.Consulting.Civil3D.Barriers.Data.Validations validations = new Autodesk.Consulting.Civil3D.Barriers.Data.Validations();
                     Autodesk.Consulting.Civil3D.Barriers.Data.DataContainer dc = dataReader.Extract(adoc.Database, validations);
-                    // OrderBy is lazy and its result is discarded, so the lists keep the order
-                    // Extract produced.
-                    dc._blockPostList.OrderBy(x => {
+                    // The lists are sorted by name.
+                    dc._blockPostList = dc._blockPostList.OrderBy(x => {
                         return x.Name;
-                    });
-                    dc._blockTerminalList.OrderBy(x => {
+                    }).ToList();
+                    dc._blockTerminalList = dc._blockTerminalList.OrderBy(x => {
                         return x.Name;
-                     });
-                    dc._layerList.OrderBy(x => {
+                     }).ToList();
+                    dc._layerList = dc._layerList.OrderBy(x => {
                      return x.Name;
-                    });
+                    }).ToList();
                     // The choice lists must exist before the grid is bound, because each combo box
                     // picks up its list when it loads.
                     InitialiseDataGridCollections(dc._blockPostList, dc._blockTerminalList, dc._layerList); ;
@@ -146,17 +146,17 @@ namespace Autodesk.Consulting.Civil3D.Barriers
       {
         layerCollection.Add(layer.Name);
       }
-      // These calls discard their results, so items stay in insertion order.
-      postCollection.OrderByDescending(x => {
+      // The choice lists are sorted in descending order.
+      postCollection = new ObservableCollection<string>(postCollection.OrderByDescending(x => {
         return x; 
-      });
-      terminalCollection.OrderByDescending(x => {
+      }));
+      terminalCollection = new ObservableCollection<string>(terminalCollection.OrderByDescending(x => {
         return x;
-      });
-      layerCollection.OrderByDescending(x =>
+      }));
+      layerCollection = new ObservableCollection<string>(layerCollection.OrderByDescending(x =>
       {
         return x;
-      });
+      }));
     }
   }
 }

@@ -1,5 +1,6 @@
 using System.Collections.ObjectModel;
 using System.Globalization;
+using System.IO;
 using System.Linq;
 using Autodesk.AutoCAD.DatabaseServices;
 using Autodesk.Civil.DatabaseServices;
@@ -40,13 +41,15 @@ namespace Civil.Tests
         [Fact]
         public void ProcessBarriers_BuildsPostsWiresRailsAndTerminalsOnce()
         {
-            var db = Host.Open(Host.Example("barriers.txt"));
+            // The terminal block is defined but not inserted, as after a rerun erased the earlier terminals.
+            var db = Host.Open(Host.Drawing(File.ReadAllLines(Host.Example("barriers.txt")).Where(l => !l.Contains("handle=401")).ToArray()));
             var rows = new ObservableCollection<Barrier>
             {
                 Row("A1", true, BarrierType.WireRope, "POST_W", 10, "TERM_A"),
                 Row("A2", true, BarrierType.RailLeft, "", 20, "<None>"),
                 Row("A3", false, BarrierType.WireRope, "POST_W", 10, "TERM_A"),
             };
+            rows[2].FlipProfile = true;
             BarrierData.ProcessBarriers(rows);
             BarrierData.ProcessBarriers(rows);
 
@@ -66,7 +69,8 @@ namespace Civil.Tests
 
             var stored = BarrierData.GetBarrierData(AlignmentOf(db, "300"));
             Assert.Equal((true, BarrierType.WireRope, "POST_W", 10.0, "TERM_A"), (stored.IsBarrier, stored.Type, stored.Post, stored.PostSpacing, stored.TerminalLead));
-            Assert.False(BarrierData.GetBarrierData(AlignmentOf(db, "302")).IsBarrier);
+            var unmarked = BarrierData.GetBarrierData(AlignmentOf(db, "302"));
+            Assert.Equal((false, true), (unmarked.IsBarrier, unmarked.FlipProfile));
         }
     }
 }

@@ -37,6 +37,7 @@ namespace Autodesk.Consulting.Civil3D.Barriers.Data
             if (XData.SetObjectXData("TerminalLead:", TerminalLead, align)) setoptions = true;
             if (XData.SetObjectXData("TerminalTrail:", TerminalTrail, align)) setoptions = true;
             if (XData.SetObjectXData("Layer:", Layer, align)) setoptions = true;
+            if (XData.SetObjectXData("FlipProfile:", FlipProfile, align)) setoptions = true;
 
             return setoptions;
         }

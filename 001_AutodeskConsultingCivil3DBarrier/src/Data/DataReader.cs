@@ -10,7 +10,8 @@ namespace Autodesk.Consulting.Civil3D.Barriers.Data
         {
             var dataContainer = new DataContainer();
 
-            // The transaction is never committed, because all objects are opened for read only.
+            // The transaction is committed so that, nested in the caller's transaction, the objects
+            // it hands back stay open until the caller's transaction ends.
             using (Transaction acTrans = acCurDb.TransactionManager.StartTransaction())
             {
                 var acBlkTbl = acTrans.GetObject(SymbolUtilityServices.GetBlockModelSpaceId(acCurDb), OpenMode.ForRead, false) as BlockTableRecord;
@@ -43,6 +44,7 @@ namespace Autodesk.Consulting.Civil3D.Barriers.Data
                     var acLyrTblRec = acTrans.GetObject(layerId, OpenMode.ForRead) as LayerTableRecord;
                     dataContainer.Add(acLyrTblRec);
                 }
+                acTrans.Commit();
             }
 
             return dataContainer;

@@ -184,7 +184,8 @@ namespace Autodesk.Consulting.Civil3D.Barriers.Data
         /// <summary>
         /// Reads the ObjectIds of the stored profile and path, so CreateSweptObject and
         /// CreateSweptObjectPath must already have run for the same barrier type. The resulting
-        /// solids are given the barrier layer and XData.
+        /// solids are given the barrier layer and XData; a failed sweep, which SweepAlongPath reports,
+        /// adds none.
         /// </summary>
         public void CreateSweptSolids(Transaction acTrans, Barrier barrier)
         {
@@ -198,6 +199,8 @@ namespace Autodesk.Consulting.Civil3D.Barriers.Data
             {
                 // One sweep at path height serves as the template for all four wires.
                 Solid3d acSolid = SweepAlongPath(SweepObjectCircle.ObjectId, SweepObjectPoly3DPath.ObjectId);
+                // A failed sweep has been reported by SweepAlongPath; there is no wire to copy.
+                if (acSolid == null) return;
                 Point3d ptDisplace = new Point3d(0, 0, 0);
 
                 // First wire
@@ -256,12 +259,14 @@ namespace Autodesk.Consulting.Civil3D.Barriers.Data
                 // A rail is a single solid with no offset applied, so the profile's own
                 // coordinates place it relative to the path.
                 Solid3d acSolid = SweepAlongPath(SweepObjectPolyLHS.ObjectId, SweepObjectPoly3DPath.ObjectId);
+                if (acSolid == null) return;
                 XData.AddXDataToObject(acSolid, XData.XDataAppName, XData.XDataValue);
                 acSolid.Layer = barrier.Layer;
             }
             else if (barrier.Type == BarrierType.RailRight)
             {
                 Solid3d acSolid = SweepAlongPath(SweepObjectPolyRHS.ObjectId, SweepObjectPoly3DPath.ObjectId);
+                if (acSolid == null) return;
                 XData.AddXDataToObject(acSolid, XData.XDataAppName, XData.XDataValue);
                 acSolid.Layer = barrier.Layer;
 
