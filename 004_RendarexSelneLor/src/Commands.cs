@@ -160,8 +160,8 @@ namespace Rendarex.SelneLor
           CurrentLangle = new CC_Langle();
 
         // Mostrar formato descriptivo-dibujado
-        CC_Dialog dlgDraw = new CC_Dialog(opt);
-        Autodesk.AutoCAD.ApplicationServices.Application.ShowModalDialog(dlgDraw);
+        using (CC_Dialog dlgDraw = new CC_Dialog(opt))
+          Autodesk.AutoCAD.ApplicationServices.Application.ShowModalDialog(dlgDraw);
       }
       catch (System.Exception e)
       {

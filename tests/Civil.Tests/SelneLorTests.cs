@@ -39,14 +39,15 @@ namespace Civil.Tests
             // Viewport 300 shows 6000 x 4000 on 240 x 160 paper (factor 0.04); 301 shows 500 x 500 on 100 x 100 (0.2).
             var drawing = Host.Drawing(File.ReadAllLines(Host.Example("parcel.txt")).Concat(new[]
                 { "VIEWPORT handle=301 space=paper center=400,100 width=100 height=100 viewcenter=1000,2000 viewheight=500", "CURRENT space=paper" }).ToArray());
-            var output = Host.Run(drawing, "RTUTM_CK\n300\n\n\n\n\nRTUTM_CK\n301\n\n\n\n\nLIST\n", Plugin);
+            // 301 once more at spacing 90: 100 / 18 rounds up to 6 cells, which would pass its edge, so 5 are drawn.
+            var output = Host.Run(drawing, "RTUTM_CK\n300\n\n\n\n\nRTUTM_CK\n301\n\n\n\n\nRTUTM_CK\n301\n90\n\n\n\nLIST\n", Plugin);
             // Defaults: spacing a tenth of the view's width, start at its lower-left corner snapped to it, mark size spacing x 0.05 x factor.
-            Assert.Equal(new[] { "600", "349200", "6279600", "1.2", "50", "750", "1750", "0.5" },
+            Assert.Equal(new[] { "600", "349200", "6279600", "1.2", "50", "750", "1750", "0.5", "50", "720", "1710", "0.9" },
                 Regex.Matches(output, "<([0-9.]+)>").Cast<Match>().Select(m => m.Groups[1].Value));
             // A mark every spacing x factor on paper from the viewport's lower-left corner.
             var marks = Host.Listed(output, "LINE").Select(l => (From: DrawingRecord.ParsePoint(l.Get("from")), To: DrawingRecord.ParsePoint(l.Get("to"))))
                 .Where(l => l.From.Y == l.To.Y).Select(l => Math.Round((l.From.X + l.To.X) / 2, 6) + "," + l.From.Y);
-            Assert.Equal(Grid(30, 20, 24, 11, 7).Concat(Grid(350, 50, 10, 11, 11)), marks);
+            Assert.Equal(Grid(30, 20, 24, 11, 7).Concat(Grid(350, 50, 10, 11, 11)).Concat(Grid(350, 50, 18, 6, 6)), marks);
             Assert.Equal(new[] { "Y= 6,279,600.00", "X= 349,200.00", "X= 349,800.00" }, Host.Listed(output, "DBTEXT").Select(t => t.Get("text")).Take(3));
         }
 
@@ -62,8 +63,16 @@ namespace Civil.Tests
                 (30.0, " N 60°0'0.00'' E "), (120.0, " N 30°0'0.00'' W "), (200.0, " S 70°0'0.00'' W "), (300.0, " S 30°0'0.00'' E "),
                 (90.0, " N 0°0'0.00''   "), (270.0, " S 0°0'0.00''   "),
                 (89.5, " N 0°30'0.00'' E "), (90.5, " N 0°30'0.00'' W "), (180.5, " S 89°30'0.00'' W "), (270.5, " S 0°30'0.00'' E "),
+                // 10.1 degrees, not exact in binary, is 10°6' and not 10°5'60''.
+                (79.9, " N 10°6'0.00'' E "),
             };
             Assert.Equal(cases.Select(c => c.Item2), cases.Select(c => c.Item1.ConvertToGeographicCoordinates()));
+        }
+
+        [Fact]
+        public void FormatNumber_PadsValuesUnder100AndKeepsTheirSign()
+        {
+            Assert.Equal(new[] { "005.50", "-003.25", "-000.25", "150.00" }, new[] { 5.5, -3.25, -0.25, 150 }.Select(n => n.FormatNumber(2)));
         }
 
         public const string Parcel = "200";

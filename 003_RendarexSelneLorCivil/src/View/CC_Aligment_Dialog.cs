@@ -60,8 +60,8 @@ namespace Rendarex.SelneLor.Civil.View {
                     }
                 );
 
-            // A cancelled or failed pick returns null and overwrites any alignment chosen earlier.
-            CurrentOptions.Axi = wrapper.Run();
+            // A cancelled or failed pick returns null and keeps any alignment chosen earlier.
+            CurrentOptions.Axi = wrapper.Run() ?? CurrentOptions.Axi;
         }
 
         private void btn_InsertarCuadro_Click(object sender, EventArgs e) {

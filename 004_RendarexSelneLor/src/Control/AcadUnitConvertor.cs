@@ -95,7 +95,9 @@ namespace Rendarex.SelneLor.Control
             int intDegree = (int) degrees;
 
             // For 12.5 degrees this gives 12°30'0.00''.
-            double minutes = (degrees - intDegree) * 60;
+            // Minutes are rounded to six places, so a fraction such as 0.1, not exact in binary,
+            // gives 6 minutes and not 5 minutes and 60 seconds.
+            double minutes = Math.Round((degrees - intDegree) * 60, 6);
             int intMinute = (int) minutes;
             double seconds = (minutes - intMinute) * 60;
 

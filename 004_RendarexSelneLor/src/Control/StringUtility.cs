@@ -54,14 +54,15 @@ namespace Rendarex.SelneLor.Control
                 // decimals gives "005.50", -3.25 gives "-003.25".
                 if (tmpAns < 100)
                 {
-                    if (tmpAns < 0) { intCmpo1 = intCmpo1.Replace("-", ""); strAns = "-"; }
+                    if (intCmpo1.StartsWith("-")) { intCmpo1 = intCmpo1.Replace("-", ""); strAns = "-"; }
                     else strAns = string.Empty;
                     // Strip group separators and signs so long.Parse sees digits only.
                     intCmpo1 = new string(intCmpo1.Where(x => "0123456789".Contains(x)).ToArray());
                     floatCmpo2 = new string(floatCmpo2.Where(x => "0123456789".Contains(x)).ToArray());
                     // Parsing the fraction as a number drops its leading zeros, so 2 decimals of
-                    // 5.05 gives "005.05" only because D2 pads them back.
-                    strAns += string.Format(txtFormatCmpo1 + "." + txtFormatCmpo2, long.Parse(intCmpo1), long.Parse(floatCmpo2));
+                    // 5.05 gives "005.05" only because D2 pads them back. Zero decimals give no
+                    // fraction, as for values of 100 or more.
+                    strAns += string.Format(txtFormatCmpo1 + (ans.Contains('.') ? "." + txtFormatCmpo2 : ""), long.Parse(intCmpo1), long.Parse(floatCmpo2));
                 }
                 else strAns = ans;
                 return strAns;

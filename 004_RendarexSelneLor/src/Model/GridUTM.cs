@@ -44,12 +44,12 @@ namespace Rendarex.SelneLor.Model
             this.ColumnCount = (int)Math.Round((Math.Abs(ptMax.X - ptMin.X)) / size);
             this.RowCount = (int)Math.Round((Math.Abs(ptMax.Y - ptMin.Y)) / size);
 
-            // With surpass, one row or column is dropped when (count + 1) * size exceeds ptMax's Y
-            // or X.
+            // With surpass, the last row or column is dropped when rounding put it past the
+            // span from ptMin to ptMax.
             if (surpass)
             {
-                if ((this.RowCount + 1) * size > ptMax.Y) this.RowCount--;
-                if ((this.ColumnCount + 1) * size > ptMax.X) this.ColumnCount--;
+                if (this.RowCount * size > Math.Abs(ptMax.Y - ptMin.Y)) this.RowCount--;
+                if (this.ColumnCount * size > Math.Abs(ptMax.X - ptMin.X)) this.ColumnCount--;
             }
 
             //0-index

@@ -34,11 +34,11 @@ namespace Rendarex.SelneLor.Runtime
           // Invocar parametros (si los hay)
           trAction(trParameters);
         }
-        catch (Exception) { }
+        catch (Exception e) { ed.WriteMessage(e.Message); }
 
         // Concluir iteracion del editor
         ui.End();
-        // Runs even when the action fails, because the exception is swallowed above, so the dialog
+        // Runs even when the action fails, because the exception is reported above, so the dialog
         // always regains focus.
         Dialog.Focus();
       }

@@ -40,7 +40,8 @@ namespace Rendarex.SelneLor.View {
             var wrapper = new EditorUserInteractionWrapper<object, Polyline>(
                 this,
                 data => selection.SelectParcel(out var obj) ? obj as Polyline : null);
-            var pl = wrapper.Run();
+            // A cancelled pick keeps the polyline chosen earlier.
+            var pl = wrapper.Run() ?? CurrentOptions.Pl;
 
             // A polyline whose last vertex repeats the first is closed; any other open one is refused.
             if (pl != null && !pl.Closed) {

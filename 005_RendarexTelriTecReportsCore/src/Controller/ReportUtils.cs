@@ -180,9 +180,10 @@ namespace Rendarex.TelriTec.Reports.Core.Controller {
         /// </summary>
         /// <param name="html">Tabla de reporte existente creada previamente por el controlador</param>
         /// <param name="row">Modelo de datos en forma de renglón con los datos de relleno a incluir</param>
-        public static void AddSlopeElementRow(this string html, SlopeElementRow row) {
-            // Strings are immutable, so this concatenation does not reach the caller's string.
-            html += row.ToHTMLFormat();
+        /// <returns>La tabla con el renglón añadido</returns>
+        public static string AddSlopeElementRow(this string html, SlopeElementRow row) {
+            // Strings are immutable, so the table with the row is handed back to the caller.
+            return html + row.ToHTMLFormat();
         }
 
         /// <summary>

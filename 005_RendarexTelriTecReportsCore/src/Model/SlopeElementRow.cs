@@ -68,12 +68,12 @@ namespace Rendarex.TelriTec.Reports.Core.Model {
 		}
 
 		/// <summary>
-		/// The label is "PC" plus the index when isEndOfCurve is true and "FC" plus the index
-		/// otherwise. For example, index 3 with the default false gives "FC3".
+		/// The label is "FC" plus the index when isEndOfCurve is true and "PC" plus the index
+		/// otherwise. For example, index 3 with the default false gives "PC3".
 		/// </summary>
 		public static SlopeElementRow CurvePointRow(int cIndex, double distance, double elevation, bool isEndOfCurve = false) {
 			return new SlopeElementRow() {
-				C = string.Format("{0}C{1}", isEndOfCurve ? 'P' : 'F', cIndex),
+				C = string.Format("{0}C{1}", isEndOfCurve ? 'F' : 'P', cIndex),
 				DistanceTotal = distance,
 				Elevation = elevation
 			};

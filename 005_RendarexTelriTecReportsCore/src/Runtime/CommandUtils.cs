@@ -162,23 +162,20 @@ namespace Rendarex.TelriTec.Reports.Core.Runtime
         {
             var ed = Application.DocumentManager.MdiActiveDocument.Editor;
 
-            // The selection prompt runs inside the transaction so the picked entity is opened
-            // before the transaction commits; a cancelled or failed pick yields null and nothing
-            // is copied.
-            var entity = RunTransaction(Application.DocumentManager.MdiActiveDocument, (doc, tr) =>
+            // The selection prompt and the property reads run inside the transaction, while the
+            // picked entity is open; a cancelled or failed pick yields null and nothing is copied.
+            var properties = RunTransaction(Application.DocumentManager.MdiActiveDocument, (doc, tr) =>
             {
                 var result = ed.GetEntity(new PromptEntityOptions("Selecciona un alineamiento"));
 
                 if (result.Status == PromptStatus.OK)
-                    return result.ObjectId.GetObject(OpenMode.ForRead) as Entity;
+                    return GetProperties(null, result.ObjectId.GetObject(OpenMode.ForRead) as Entity);
                 else
                     return null;
             });
 
-            if (entity != null)
+            if (properties != null)
             {
-                var properties = GetProperties(null, entity);
-
                 var props = properties.ToString();
 
                 ed.WriteMessage("Copiado en el porta papeles");

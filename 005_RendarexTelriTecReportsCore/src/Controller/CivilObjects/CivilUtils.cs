@@ -34,9 +34,9 @@ namespace Rendarex.TelriTec.Reports.Core.Controller.CivilObjects {
                     // The curve's ends lie on the two tangents and its centre point is the vertex.
                     new AlignmentArc(new Point2d(pc, profile.ElevationAt(pc)), new Point2d(v.Station, v.Elevation), new Point2d(fc, profile.ElevationAt(fc)), v.CurveLength)
                         .CalculateKFactor(out double k);
-                    rows.Add(SlopeElementRow.CurvePointRow(i, pc - start, profile.ElevationAt(pc), true));
+                    rows.Add(SlopeElementRow.CurvePointRow(i, pc - start, profile.ElevationAt(pc)));
                     rows.Add(SlopeElementRow.VertexCurveRow(i, v.Station - start, v.CurveLength, v.Elevation, Math.Abs(k), k > 0));
-                    rows.Add(SlopeElementRow.CurvePointRow(i, fc - start, profile.ElevationAt(fc)));
+                    rows.Add(SlopeElementRow.CurvePointRow(i, fc - start, profile.ElevationAt(fc), true));
                 }
                 else rows.Add(SlopeElementRow.VertexRow(i, v.Station - start, v.Elevation));
             }

@@ -96,7 +96,8 @@ namespace Rendarex.TelriTec.Reports.Core.View.Controls
             this.List.Items.Clear();
             this.entry_count = entries.Count();
             this.entry_progress = 0;
-            this.ProgressVisibility = true;
+            // With no entries no row reports progress, so the overlay is not shown.
+            this.ProgressVisibility = this.entry_count > 0;
             await Task.Factory.StartNew(() =>
             {
                 if (Application.Current == null)

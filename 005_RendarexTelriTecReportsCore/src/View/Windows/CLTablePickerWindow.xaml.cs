@@ -17,6 +17,7 @@ namespace Rendarex.TelriTec.Reports.Core.View.Windows {
         public CLTablePickerWindow(string reportTitle)
         {
             InitializeComponent();
+            this.Title = reportTitle;
         }
         void Button_Click(object sender, RoutedEventArgs e)
         {
