@@ -142,6 +142,8 @@ Public Class Form1
                 ActualizaRadio()
             End If
         End If
+        ResulActualizados = False
+        lbEstatus.Text = "NO están actualizados   > > >"
     End Sub
 
 
@@ -394,6 +396,8 @@ Public Class Form1
         Dim EstIncreTrazo As Integer
         Dim Cadena As Double
         ObtieneDatosParaTabla(ST, PC, PT, Cadena, EstIncreTrazo, PrinACada)
+        ' One row for PC, one for each station from Cadena to PT, one for PT and one for the center.
+        ReDim Tabla(CInt(Math.Ceiling((PT - Cadena) / EstIncreTrazo)) + 4, 7)
         ' CreaTabla sets NumPun, which GiraXYDeTabla and GrabaCSV read. CreaTabla must therefore
         ' run before them.
         CreaTabla(Tabla, ST, PC, PT, Cadena, EstIncreTrazo)
@@ -416,6 +420,8 @@ Public Class Form1
         Dim EstIncreTrazo As Integer
         Dim Cadena As Double
         ObtieneDatosParaTabla(ST, PC, PT, Cadena, EstIncreTrazo, PrinACada)
+        ' One row for PC, one for each station from Cadena to PT, one for PT and one for the center.
+        ReDim Tabla(CInt(Math.Ceiling((PT - Cadena) / EstIncreTrazo)) + 4, 7)
         CreaTabla(Tabla, ST, PC, PT, Cadena, EstIncreTrazo)
         If chUsar.Checked Then
             GiraXYDeTabla(Tabla)
@@ -511,8 +517,8 @@ Public Class Form1
 
     ''' <summary>
     ''' Builds the staking table. Row 1 is PC, rows 2 to NumPun-1 are the stations, row NumPun is
-    ''' PT, and row NumPun+1 is the curve center with column 1 = 0. The array's rows run from 0 to
-    ''' 100, so NumPun+1 must not exceed 100. Coordinates are local: the entering tangent runs along
+    ''' PT, and row NumPun+1 is the curve center with column 1 = 0. The callers size the array's
+    ''' rows to the stations from Cadena to PT. Coordinates are local: the entering tangent runs along
     ''' +X and PI lies at (tbPIX, tbPIY).
     ''' </summary>
     Private Sub CreaTabla(ByRef Tabla(,) As Double, ST As Double, PC As Double, PT As Double, ByVal Cadena As Double, EstIncreTrazo As Double)

@@ -182,17 +182,17 @@ Partial Class Form1
         'OpenFileDialog1
         '
         Me.OpenFileDialog1.FileName = "OpenFileDialog1"
-        Me.OpenFileDialog1.Filter = """vf1 files (*.vf1)|*.vf1|All files (*.*)|*.*"""
+        Me.OpenFileDialog1.Filter = "vf1 files (*.vf1)|*.vf1|All files (*.*)|*.*"
         '
         'OpenFileDialog2
         '
         Me.OpenFileDialog2.FileName = "OpenFileDialog2"
-        Me.OpenFileDialog2.Filter = """vf1 files (*.vf2)|*.vf2|All files (*.*)|*.*"""
+        Me.OpenFileDialog2.Filter = "vf1 files (*.vf2)|*.vf2|All files (*.*)|*.*"
         '
         'OpenFileDialog3
         '
         Me.OpenFileDialog3.FileName = "OpenFileDialog3"
-        Me.OpenFileDialog3.Filter = """vf1 files (*.pu1)|*.pu1|All files (*.*)|*.*"""
+        Me.OpenFileDialog3.Filter = "vf1 files (*.pu1)|*.pu1|All files (*.*)|*.*"
         '
         'Button5
         '
@@ -249,7 +249,7 @@ Partial Class Form1
         'OpenFileDialog4
         '
         Me.OpenFileDialog4.FileName = "OpenFileDialog4"
-        Me.OpenFileDialog4.Filter = """vf1 files (*.ve1)|*.ve1|All files (*.*)|*.*"""
+        Me.OpenFileDialog4.Filter = "vf1 files (*.ve1)|*.ve1|All files (*.*)|*.*"
         '
         'Button6
         '
@@ -624,12 +624,12 @@ Partial Class Form1
         'OpenFileDialog5
         '
         Me.OpenFileDialog5.FileName = "OpenFileDialog5"
-        Me.OpenFileDialog5.Filter = """vf files (*.vf)|*.vf|All files (*.*)|*.*"""
+        Me.OpenFileDialog5.Filter = "vf files (*.vf)|*.vf|All files (*.*)|*.*"
         '
         'OpenFileDialog6
         '
         Me.OpenFileDialog6.FileName = "OpenFileDialog6"
-        Me.OpenFileDialog6.Filter = """txt files (*.txt)|*.txt|All files (*.*)|*.*"""
+        Me.OpenFileDialog6.Filter = "txt files (*.txt)|*.txt|All files (*.*)|*.*"
         '
         'Form1
         '

@@ -519,7 +519,7 @@ Public Class Form1
             Label6.Text = "Contenido: " & fileName8
 
             Dim projectFilename As String = fileName7
-            Dim sReader As New StreamReader(projectFilename)
+            Using sReader As New StreamReader(projectFilename)
 
             Label1.Text = fileName7.ToString()
 
@@ -639,6 +639,7 @@ Public Class Form1
                     ProgressBar1.PerformStep()
                 Next
             End While
+            End Using
 
             ProgressBar1.Hide()
 
@@ -786,7 +787,7 @@ Public Class Form1
             fileName10 = TextBox9.Text & "\" & "CM" & TextBox10.Text & TextBox11.Text & ".vf"
 
             Dim projectFilename As String = fileName9
-            Dim reader As New StreamReader(projectFilename)
+            Using reader As New StreamReader(projectFilename)
 
             Dim words As String() = New String(3) {}
             Dim words2 As String() = New String(2) {}
@@ -870,6 +871,7 @@ Public Class Form1
                 End If
 
             End While
+            End Using
 
             Dim dv1 As New DataView(table)
             dv1.Sort = "indice ASC, zero DESC"

@@ -49,6 +49,31 @@ Public Class PruFormCivilTests
     End Sub
 
     <Fact>
+    Public Sub CSV_WithAnIncrementOfOneHoldsOverAHundredStations()
+        Dim folder = FormDriver.NewFolder()
+        Using driver = NewDriver()
+            driver.SetText("tbDirTra", folder)
+            driver.Find(Of RadioButton)("rbIncreValor").Checked = True
+            driver.SetText("tbValor", "1")
+            driver.Click("buCSV")
+            ' PC 9927.416, stations 9928 to 10070 every metre, PT 10070.273
+            Dim rows = File.ReadAllLines(Path.Combine(folder, "Tabla.CSV"))
+            Assert.Equal(2 + 145, rows.Length)
+            Assert.StartsWith("10070.273", rows(146))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub RadiusMode_ChangingTheDegreeDefinitionMarksTheResultsStale()
+        Using driver = NewDriver()
+            driver.Find(Of RadioButton)("rbRadio").Checked = True
+            driver.Click("buActualiza")
+            driver.Find(Of RadioButton)("rbGradoCuerda").Checked = True
+            Assert.StartsWith("NO", driver.GetText("lbEstatus"))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub DXF_WritesTheStationsLinesArcAndTexts()
         Dim folder = FormDriver.NewFolder()
         Using driver = NewDriver()
