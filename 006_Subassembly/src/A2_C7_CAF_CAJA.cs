@@ -48,9 +48,7 @@ namespace Subassembly
             }
             else
             {
-                // A dll exists but no template does, so nothing is loaded here and every method
-                // call later meets null MethodInfo fields.
-                return;
+                // With the proxy DLL but no template nothing can be rebuilt: the existing DLL is loaded as it is.
             }
 
             if (needRegenerate)

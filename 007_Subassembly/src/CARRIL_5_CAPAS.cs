@@ -49,7 +49,9 @@ namespace Subassembly
                     bCompile = true;
             }
             else
-                return;
+            {
+                // With the proxy DLL but no template nothing can be rebuilt: the existing DLL is loaded as it is.
+            }
 
             if (bCompile)
             {

@@ -54,10 +54,7 @@ namespace Subassembly
                 }
                 else
                 {
-                    // When the DLL exists but the template is missing, this returns before
-                    // InitializeMethods, so the existing DLL is not loaded and every method field
-                    // stays null.
-                    return;//can't find a template. so just return, we can't do anything
+                    // With the proxy DLL but no template nothing can be rebuilt: the existing DLL is loaded as it is.
                 }
             }
 

@@ -42,9 +42,7 @@ namespace Subassembly
             }
             else
             {
-                // Proxy exists but template is missing, so the methods are never bound and every
-                // instance call will throw NullReferenceException.
-                return;
+                // With the proxy DLL but no template nothing can be rebuilt: the existing DLL is loaded as it is.
             }
 
             if (bDoIt)

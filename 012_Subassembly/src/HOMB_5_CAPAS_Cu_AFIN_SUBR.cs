@@ -15,7 +15,7 @@ namespace Subassembly
         /// <summary>
         /// Runs once, before first use of the type; if the proxy dll is missing and the template is
         /// absent too, it is compiled from the template, and if the dll exists but the template is
-        /// absent, nothing is loaded and every wrapper call then fails on null method fields.
+        /// absent, the existing dll is loaded as it is.
         /// </summary>
         static HOMB_5_CAPAS_Cu_AFIN_SUBR()
         {
@@ -44,8 +44,7 @@ namespace Subassembly
             }
             else
             {
-                //Cannot find our template file, it's an ERROR, we should re-install our Add-On
-                return;
+                // With the proxy DLL but no template nothing can be rebuilt: the existing DLL is loaded as it is.
             }
 
             //If the proxy DLL does not exist or is outdated, we need to generate it by CodeDom.

@@ -52,9 +52,7 @@ namespace Subassembly
             }
             else
             {
-                // With the library present but no template, the method returns early: the library
-                // is neither rebuilt nor loaded, so every method field and the instance stay null.
-                return;
+                // With the proxy DLL but no template nothing can be rebuilt: the existing DLL is loaded as it is.
             }
             if (recompile)
             {

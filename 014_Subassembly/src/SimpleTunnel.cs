@@ -39,8 +39,7 @@ namespace Subassembly
                 // If proxy DLL gets older than template file(.tpl), it has potential risk to be out-of-sync which one should rebuild DLL
                 if (File.Exists(templateFile))
                 {
-                    // Reached only when both files exist; a missing template returns early and
-                    // leaves every field null.
+                    // Reached only when both files exist.
                     DateTime dllLastTimestamp = File.GetLastWriteTime(dllFile);
                     DateTime templateFileLastTimestamp = File.GetLastWriteTime(templateFile);
                     // Strictly older triggers a rebuild; equal timestamps keep the existing DLL.
@@ -49,8 +48,7 @@ namespace Subassembly
                 }
                 else
                 {
-                    // If the template file doesn't exist, probably there is sth wrongly released, should not load any assembly 
-                    return;
+                    // With the proxy DLL but no template nothing can be rebuilt: the existing DLL is loaded as it is.
                 }
             }
 

@@ -13,8 +13,7 @@ namespace Subassembly
     internal class HOMB_5_CAPAS_Cu_AFIN
     {
         /// <summary>
-        /// Stays null if the proxy library is absent with no template, or if loading fails; each
-        /// forwarding call then invokes on a null target.
+        /// Stays null if loading fails; each forwarding call then invokes on a null target.
         /// </summary>
         private static object _subassemblyProxy;
         private static MethodInfo _DrawMethod;
@@ -36,7 +35,7 @@ namespace Subassembly
             string templateFile = Path.Combine(executablePath, "ProxyDllTemplate.tpl");
             bool flag = false;
             // The library is rebuilt when it is missing, or when the template has been written
-            // later than it. With a library but no template, the stored methods stay null.
+            // later than it. With a library but no template, the library is loaded as it is.
             if (!File.Exists(dllFile))
             {
                 flag = true;
@@ -52,8 +51,7 @@ namespace Subassembly
             }
             else
             {
-                // Nothing can be built here, so loading is skipped.
-                return;
+                // With the proxy DLL but no template nothing can be rebuilt: the existing DLL is loaded as it is.
             }
 
             if (flag)

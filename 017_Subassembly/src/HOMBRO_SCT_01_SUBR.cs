@@ -44,7 +44,9 @@ namespace Subassembly
                         proceedToCompile = true;
                 }
                 else
-                    return;
+                {
+                    // With the proxy DLL but no template nothing can be rebuilt: the existing DLL is loaded as it is.
+                }
             }
             if (proceedToCompile)
             {

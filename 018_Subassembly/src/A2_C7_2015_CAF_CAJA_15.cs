@@ -40,9 +40,7 @@ namespace Subassembly {
                     bShouldCreateDll = true;
                 }
             } else {
-                // The DLL exists but the template is missing, so no rebuild is possible and the
-                // methods are never bound. Every public call then fails on a null MethodInfo.
-                return;
+                // With the proxy DLL but no template nothing can be rebuilt: the existing DLL is loaded as it is.
             }
 
             if (bShouldCreateDll) {

@@ -86,8 +86,7 @@ namespace Subassembly
            }
            else
            {
-               // if template file is missing, you can not rebuild the proxy dll for any update either
-               return;
+               // With the proxy DLL but no template nothing can be rebuilt: the existing DLL is loaded as it is.
            }
 
            if (shouldCompile)

@@ -43,7 +43,9 @@ namespace Subassembly
                     regenerateProxy = true;
             }
             else
-                return;
+            {
+                // With the proxy DLL but no template nothing can be rebuilt: the existing DLL is loaded as it is.
+            }
 
             if (regenerateProxy)
             {
@@ -70,9 +72,7 @@ namespace Subassembly
             }
 
 
-            // Loading and binding are skipped only on the early return, when the proxy DLL exists
-            // but no template is found, so an existing proxy then stays unbound and every
-            // forwarding method fails.
+            // An existing proxy is bound even when no template is found.
             InitializeMethods(proxyDllFile);
         }
 

@@ -57,8 +57,7 @@ namespace Subassembly
                     }
                     else
                     {
-                        // when no proxy dll is installed, template file does not exist
-                        return;
+                        // With the proxy DLL but no template nothing can be rebuilt: the existing DLL is loaded as it is.
                     }
                 }
                 if (bNeedToRecompileProxyDll)

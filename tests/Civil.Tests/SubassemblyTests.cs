@@ -37,10 +37,13 @@ namespace Civil.Tests
         public void Subassembly_CompilesItsProxyAndForwardsItsFourCalls(string name, string version, string xaml)
         {
             var folder = HostCopy();
-            var lines = Run(folder, name).Split('\n').Where(l => l.StartsWith(name + ".")).ToArray();
-            Assert.Equal(new[] { "GetInputParameters", "GetOutputParameters", "GetLogicalNames", "Draw" }
-                .Select(m => name + "." + m + " version " + version + " xaml " + xaml), lines);
+            var calls = new[] { "GetInputParameters", "GetOutputParameters", "GetLogicalNames", "Draw" }
+                .Select(m => name + "." + m + " version " + version + " xaml " + xaml);
+            Assert.Equal(calls, Run(folder, name).Split('\n').Where(l => l.StartsWith(name + ".")));
             Assert.True(File.Exists(Path.Combine(folder, xaml + "_Proxy.dll")));
+            // An installed proxy without its template is loaded as it is.
+            File.Delete(Path.Combine(folder, "ProxyDllTemplate.tpl"));
+            Assert.Equal(calls, Run(folder, name).Split('\n').Where(l => l.StartsWith(name + ".")));
         }
 
         [Fact]
