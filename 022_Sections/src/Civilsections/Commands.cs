@@ -100,18 +100,19 @@ namespace Civilsections
                             }
                             PromptEntityOptions opts = new PromptEntityOptions("\nSelect an alignment: ");
                             opts.SetRejectMessage("\nOnly alignments");
+                            opts.AddAllowedClass(typeof(Alignment), false);
                             PromptEntityResult res = ed.GetEntity(opts);
-                            // Cancelling the pick leaves the command without the file reader being
-                            // closed.
+                            // Cancelling the pick leaves the command; the finally below closes the
+                            // file reader.
                             if (res.Status != PromptStatus.OK) return;
                             ObjectId AlignId = res.ObjectId;
                             Alignment AlignObj = tr.GetObject(AlignId, OpenMode.ForWrite) as Alignment;
                             ObjectId SampleGrpID = SampleLineGroup.Create("SampleLineGroup for" + AlignObj.Name.ToString(), AlignObj.ObjectId);
                             SampleLineGroup SampleGroup = tr.GetObject(SampleGrpID, OpenMode.ForWrite) as SampleLineGroup;
-                            int aligngnum = 0;
+                            int aligngnum = -1;
                             // The COM alignment is found by matching its ObjectID with the managed
-                            // id's OldId; with no match the index stays 0 and the first alignment
-                            // is used.
+                            // id's OldId; with no match, as for an alignment in a site, the index
+                            // stays -1 and Item fails instead of taking another alignment.
                             for (int k = 0; k <= m_oAeccDoc.AlignmentsSiteless.Count - 1; k++)
                             {
                                 if (m_oAeccDoc.AlignmentsSiteless.Item(k).ObjectID.ToString() == AlignId.OldId.ToString())
@@ -119,15 +120,14 @@ namespace Civilsections
                                     aligngnum = k;
                                 }
                             }
-                            // Sample lines are added to the first sample line group of the
-                            // alignment, which is not necessarily the group created just above.
+                            // Sample lines are added to the sample line group created just above.
                             IAeccAlignment AECCAlign = m_oAeccDoc.AlignmentsSiteless.Item(aligngnum);
                             for (int k = 0; k < N1; k++)
                             {
                                 // Each row of the file gives station, left width and right width,
                                 // in that order, and all three must parse as numbers or Convert
                                 // throws.
-                                IAeccSampleLine SAMPLE = AECCAlign.SampleLineGroups.Item(0).SampleLines.AddByStation(AECCAlign.Name.ToString() + "At Station:" + SETS[k, 0], Convert.ToDouble(SETS[k, 0]), Convert.ToDouble(SETS[k, 1]), Convert.ToDouble(SETS[k, 2]));
+                                IAeccSampleLine SAMPLE = AECCAlign.SampleLineGroups.Item(SampleGroup.Name).SampleLines.AddByStation(AECCAlign.Name.ToString() + "At Station:" + SETS[k, 0], Convert.ToDouble(SETS[k, 0]), Convert.ToDouble(SETS[k, 1]), Convert.ToDouble(SETS[k, 2]));
                             }
                             filereader.Close();
                         }
@@ -135,6 +135,10 @@ namespace Civilsections
                         catch (IOException)
                         {
                             MessageBox.Show("Error reading from file", "File error", MessageBoxButtons.OK, MessageBoxIcon.Stop);
+                        }
+                        finally
+                        {
+                            filereader?.Close();
                         }
 
 
@@ -323,7 +327,9 @@ namespace Civilsections
                             {
                                 ed.WriteMessage(ex.Message);
                             }
-                            int aligngnum = 0;
+                            // With no match, as for an alignment in a site, Item(-1) fails instead
+                            // of taking another alignment.
+                            int aligngnum = -1;
                             for (int k = 0; k <= m_oAeccDoc.AlignmentsSiteless.Count - 1; k++)
                             {
                                 if (m_oAeccDoc.AlignmentsSiteless.Item(k).ObjectID.ToString() == AlignId.OldId.ToString())
@@ -341,7 +347,7 @@ namespace Civilsections
                             {
                                 // The left swath is -MIN, so a leftmost offset of -12.5 gives a
                                 // 12.5 left width, and MAX is the right width.
-                                IAeccSampleLine aeccSampleLine = alignment.SampleLineGroups.Item(0).SampleLines.AddByStation("Sampled stations at:" + X1[k] + AlignObj.Name.ToString(), X1[k], -1 * MIN[k], MAX[k]);
+                                IAeccSampleLine aeccSampleLine = alignment.SampleLineGroups.Item(SampleGroup.Name).SampleLines.AddByStation("Sampled stations at:" + X1[k] + AlignObj.Name.ToString(), X1[k], -1 * MIN[k], MAX[k]);
                             }
                             SectionSourceCollection SectionSources = SampleGroup.GetSectionSources();
                             foreach (SectionSource Sources in SectionSources)
@@ -361,7 +367,10 @@ namespace Civilsections
                         {
                             MessageBox.Show("Error reading from file", "File error", MessageBoxButtons.OK, MessageBoxIcon.Stop);
                         }
-                        filereader.Close();
+                        finally
+                        {
+                            filereader?.Close();
+                        }
                     }
 
                 }
@@ -395,7 +404,7 @@ namespace Civilsections
                     for (int k = 0; k < PromptSelectionResult24.Value.Count; k++)
                     {
                         ObjectId SECTIONID = PromptSelectionResult24.Value[k].ObjectId;
-                        Autodesk.Civil.DatabaseServices.Section SECTIONOBJ = Transaction24.GetObject(SECTIONID, OpenMode.ForWrite) as Autodesk.Civil.DatabaseServices.Section;
+                        Autodesk.Civil.DatabaseServices.Section SECTIONOBJ = Transaction24.GetObject(SECTIONID, OpenMode.ForRead) as Autodesk.Civil.DatabaseServices.Section;
                         //a sections has the following properties: SectionData
                         if (SECTIONOBJ != null)
                         {
@@ -488,7 +497,7 @@ namespace Civilsections
                     for (int k = 0; k < PromptSelectionResult24.Value.Count; k++)
                     {
                         ObjectId SECTIONID = PromptSelectionResult24.Value[k].ObjectId;
-                        Autodesk.Civil.DatabaseServices.Section SECTIONOBJ = Transaction24.GetObject(SECTIONID, OpenMode.ForWrite) as Autodesk.Civil.DatabaseServices.Section;
+                        Autodesk.Civil.DatabaseServices.Section SECTIONOBJ = Transaction24.GetObject(SECTIONID, OpenMode.ForRead) as Autodesk.Civil.DatabaseServices.Section;
                         //a sections has the following properties: SectionData
                         if (SECTIONOBJ != null)
                         {

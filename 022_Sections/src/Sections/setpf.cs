@@ -79,6 +79,7 @@ namespace Sections
 
 
             PromptEntityResult result = ed.GetEntity(opts);
+            if (result.Status != PromptStatus.OK) return;
             ObjectId objId = result.ObjectId;
 
 
@@ -131,7 +132,6 @@ namespace Sections
         private void btnSelSecs_Click(object sender, EventArgs e)
         {
 
-            LSbox1.Items.Clear();
 
 
 
@@ -155,8 +155,8 @@ namespace Sections
 
             if (Secresss.Status != PromptStatus.OK) return;
             // The whole selection is kept for the caller, including objects that are not sections.
-            // A cancelled prompt returns above and leaves the previous selection here, even though
-            // LSbox1 has already been cleared.
+            // A cancelled prompt returns above and leaves the previous selection and its list.
+            LSbox1.Items.Clear();
             Secresssss = Secresss;
 
             using (Autodesk.AutoCAD.DatabaseServices.Transaction acTrans = adb.TransactionManager.StartTransaction())
@@ -174,7 +174,7 @@ namespace Sections
 
 
 
-                        var sec = acTrans.GetObject(objID, OpenMode.ForWrite) as Autodesk.Civil.DatabaseServices.Section;
+                        var sec = acTrans.GetObject(objID, OpenMode.ForRead) as Autodesk.Civil.DatabaseServices.Section;
                         if(sec==null){}else{
                         // p counts only objects that are sections, so list numbers stay
                         // consecutive. Sta is indexed by i, so slots for non-section objects stay
