@@ -396,8 +396,6 @@ Public Class Form1
         Dim EstIncreTrazo As Integer
         Dim Cadena As Double
         ObtieneDatosParaTabla(ST, PC, PT, Cadena, EstIncreTrazo, PrinACada)
-        ' One row for PC, one for each station from Cadena to PT, one for PT and one for the center.
-        ReDim Tabla(CInt(Math.Ceiling((PT - Cadena) / EstIncreTrazo)) + 4, 7)
         ' CreaTabla sets NumPun, which GiraXYDeTabla and GrabaCSV read. CreaTabla must therefore
         ' run before them.
         CreaTabla(Tabla, ST, PC, PT, Cadena, EstIncreTrazo)
@@ -420,8 +418,6 @@ Public Class Form1
         Dim EstIncreTrazo As Integer
         Dim Cadena As Double
         ObtieneDatosParaTabla(ST, PC, PT, Cadena, EstIncreTrazo, PrinACada)
-        ' One row for PC, one for each station from Cadena to PT, one for PT and one for the center.
-        ReDim Tabla(CInt(Math.Ceiling((PT - Cadena) / EstIncreTrazo)) + 4, 7)
         CreaTabla(Tabla, ST, PC, PT, Cadena, EstIncreTrazo)
         If chUsar.Checked Then
             GiraXYDeTabla(Tabla)
@@ -517,8 +513,8 @@ Public Class Form1
 
     ''' <summary>
     ''' Builds the staking table. Row 1 is PC, rows 2 to NumPun-1 are the stations, row NumPun is
-    ''' PT, and row NumPun+1 is the curve center with column 1 = 0. The callers size the array's
-    ''' rows to the stations from Cadena to PT. Coordinates are local: the entering tangent runs along
+    ''' PT, and row NumPun+1 is the curve center with column 1 = 0. The array's rows are sized
+    ''' here to the stations from Cadena to PT. Coordinates are local: the entering tangent runs along
     ''' +X and PI lies at (tbPIX, tbPIY).
     ''' </summary>
     Private Sub CreaTabla(ByRef Tabla(,) As Double, ST As Double, PC As Double, PT As Double, ByVal Cadena As Double, EstIncreTrazo As Double)
@@ -542,6 +538,9 @@ Public Class Form1
         CadenaEnCuerdas = rbCadeArco.Checked
         LongitudCurva = Val(tbLonCurva.Text)
 
+
+        ' One row for PC, one for each station from Cadena to PT, one for PT and one for the center.
+        ReDim Tabla(CInt(Math.Ceiling((PT - Cadena) / EstIncreTrazo)) + 4, 7)
 
         ' CADENAMIENTOS
         NumPun = 1

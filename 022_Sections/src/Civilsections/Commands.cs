@@ -129,7 +129,6 @@ namespace Civilsections
                                 // throws.
                                 IAeccSampleLine SAMPLE = AECCAlign.SampleLineGroups.Item(SampleGroup.Name).SampleLines.AddByStation(AECCAlign.Name.ToString() + "At Station:" + SETS[k, 0], Convert.ToDouble(SETS[k, 0]), Convert.ToDouble(SETS[k, 1]), Convert.ToDouble(SETS[k, 2]));
                             }
-                            filereader.Close();
                         }
 
                         catch (IOException)
