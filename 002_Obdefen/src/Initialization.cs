@@ -29,7 +29,7 @@ namespace Obdefen
         [CommandMethod("CECuantifica")]
         public void cmdCECuantifica()
         {
-            Editor doc = AutocadApp.DocumentManager.MdiActiveDocument.Editor;
+            Editor editor = AutocadApp.DocumentManager.MdiActiveDocument.Editor;
             Autodesk.Civil.ApplicationServices.CivilDocument civildoc = CivilApp.ActiveDocument;
             Database db = Autodesk.AutoCAD.DatabaseServices.HostApplicationServices.WorkingDatabase;
             using (Transaction tm = db.TransactionManager.StartTransaction())
@@ -47,7 +47,7 @@ namespace Obdefen
                     foreach (ObjectId entId in btr)
                     {
                         Entity ent = (Entity)tm.GetObject(entId, OpenMode.ForRead);
-                        string tipo = ent.GetType().Name.ToString();
+                        string tipo = ent.GetType().Name;
                         string handle = ent.Handle.ToString();
                         string layer = ent.Layer;
                         double area = 0, volumen = 0;
@@ -95,22 +95,22 @@ namespace Obdefen
                 // Cancelling the dialog writes nothing and prints no message.
                 if (dresult == System.Windows.Forms.DialogResult.OK)
                 {
-                    string nameappend = dlgSaveFileDialog.Filename;
+                    string fileName = dlgSaveFileDialog.Filename;
                     try
                     {
-                       using (System.IO.TextWriter writer = new System.IO.StreamWriter(nameappend))
+                       using (System.IO.TextWriter writer = new System.IO.StreamWriter(fileName))
                         {
                             foreach(string line in volumeInfo)
                             {
                                 writer.WriteLine(line);
                             }
                             writer.Close();
-                            doc.WriteMessage("\nEl archivo " + nameappend + " ha sido creado");                        
+                            editor.WriteMessage("\nEl archivo " + fileName + " ha sido creado");                        
                         }
                     }
                     catch (System.Exception)
                     {
-                        doc.WriteMessage("\nNo fue posible crear el archivo " + nameappend);
+                        editor.WriteMessage("\nNo fue posible crear el archivo " + fileName);
                         // Rethrowing after the message lets the host still see the original
                         // exception.
                         throw;
