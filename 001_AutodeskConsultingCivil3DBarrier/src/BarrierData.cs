@@ -133,8 +133,7 @@ namespace Autodesk.Consulting.Civil3D.Barriers
       Editor ed = Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument.Editor;
 
       // check for Site?
-      ObjectIdCollection siteCollection = new ObjectIdCollection();
-      siteCollection = doc.GetSiteIds();
+      ObjectIdCollection siteCollection = doc.GetSiteIds();
       // FeatureLine.Create needs a site, so one is created when the drawing has none.
       if (siteCollection.Count < 1)
       {
@@ -156,11 +155,11 @@ namespace Autodesk.Consulting.Civil3D.Barriers
           {
             // find Barrier Entry in barrierCollection
             Barrier barrier = new Barrier();
-            foreach (Barrier barCol in barrierCollection)
+            foreach (Barrier entry in barrierCollection)
             {
-              if (barCol.Alignment == alignment.Name)
+              if (entry.Alignment == alignment.Name)
               {
-                barrier = barCol;
+                barrier = entry;
                 break;
               }
             }
@@ -235,17 +234,17 @@ namespace Autodesk.Consulting.Civil3D.Barriers
             // add terminals
             // firstly, lead start
             Point3d ptStartAlign = featureLine.GetPointAtParameter(0);
-            Vector3d ptStartDir = featureLine.GetFirstDerivative(ptStartAlign);
-            double angStartInDegrees = Vector3d.XAxis.GetAngleTo(ptStartDir, Vector3d.ZAxis);
+            Vector3d startDir = featureLine.GetFirstDerivative(ptStartAlign);
+            double startAngle = Vector3d.XAxis.GetAngleTo(startDir, Vector3d.ZAxis);
             Point3d ptEnd = ptColArray[ptColArray.Count - 1];
             // The derivative is taken 0.1 before the end parameter, a point inside the curve, to
             // get the direction coming into the last point.
             double ptEndParam = featureLine.GetParameterAtPoint(ptEnd); 
-            Vector3d ptEndDir = featureLine.GetFirstDerivative(ptEndParam-0.1);
-            double angEndInDegrees = Vector3d.XAxis.GetAngleTo(ptEndDir, Vector3d.ZAxis);
+            Vector3d endDir = featureLine.GetFirstDerivative(ptEndParam-0.1);
+            double endAngle = Vector3d.XAxis.GetAngleTo(endDir, Vector3d.ZAxis);
             if (BlockExists(dbDWG, barrier.TerminalLead))
             {
-              BlockReference brLead = AddBlockReference(barrier.TerminalLead, ptColArray[0], angStartInDegrees, barrier.Layer);
+              BlockReference brLead = AddBlockReference(barrier.TerminalLead, ptColArray[0], startAngle, barrier.Layer);
               XData.AddXDataToObject(brLead, XData.XDataAppName, XData.XDataValue);
               brLead.Layer = barrier.Layer;
               // Lead terminal tilt: rise over a 0.1 run gives the grade. For example, a Z
@@ -260,7 +259,7 @@ namespace Autodesk.Consulting.Civil3D.Barriers
             if (BlockExists(dbDWG, barrier.TerminalTrail))
             {
               // second, trail end
-              BlockReference brTrail = AddBlockReference(barrier.TerminalTrail, ptColArray[ptColArray.Count - 1], angEndInDegrees + System.Math.PI, barrier.Layer);
+              BlockReference brTrail = AddBlockReference(barrier.TerminalTrail, ptColArray[ptColArray.Count - 1], endAngle + System.Math.PI, barrier.Layer);
                 XData.AddXDataToObject(brTrail, XData.XDataAppName, XData.XDataValue);
                 brTrail.Layer = barrier.Layer;
                 Point3d ptEnd1 = featureLine.GetPointAtDist(featureLine.Length2D - 0.1);
@@ -327,8 +326,8 @@ namespace Autodesk.Consulting.Civil3D.Barriers
       {
         Point3d ptOnAlign = featureLine.GetPointAtDist(offsetStart);
         Vector3d dirAlign = featureLine.GetFirstDerivative(ptOnAlign);
-        double angInDegrees = Vector3d.XAxis.GetAngleTo(dirAlign, Vector3d.ZAxis);
-        BlockReference brRef = AddBlockReference(barrier.Post, ptOnAlign, angInDegrees, barrier.Layer);
+        double angle = Vector3d.XAxis.GetAngleTo(dirAlign, Vector3d.ZAxis);
+        BlockReference brRef = AddBlockReference(barrier.Post, ptOnAlign, angle, barrier.Layer);
         XData.AddXDataToObject(brRef, XData.XDataAppName, XData.XDataValue);
         offsetStart += barrier.PostSpacing;
       }

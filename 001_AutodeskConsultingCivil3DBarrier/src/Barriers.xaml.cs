@@ -61,12 +61,11 @@ namespace Autodesk.Consulting.Civil3D.Barriers
                     }).ToList();
                     // The choice lists must exist before the grid is bound, because each combo box
                     // picks up its list when it loads.
-                    InitialiseDataGridCollections(dc._blockPostList, dc._blockTerminalList, dc._layerList); ;
+                    InitialiseDataGridCollections(dc._blockPostList, dc._blockTerminalList, dc._layerList);
                     barrierCollection = new ObservableCollection<Barrier>();
                     foreach (Autodesk.Civil.DatabaseServices.Alignment alignment in dc._alignmentList)
                     {
-                        Barrier barrier = new Barrier();
-                        barrier = BarrierData.GetBarrierData(alignment);
+                        Barrier barrier = BarrierData.GetBarrierData(alignment);
                         if (barrier != null)
                         {
                             barrierCollection.Add(barrier);

@@ -14,20 +14,20 @@ namespace Autodesk.Consulting.Civil3D.Barriers.Data
             // it hands back stay open until the caller's transaction ends.
             using (Transaction acTrans = acCurDb.TransactionManager.StartTransaction())
             {
-                var acBlkTbl = acTrans.GetObject(SymbolUtilityServices.GetBlockModelSpaceId(acCurDb), OpenMode.ForRead, false) as BlockTableRecord;
+                var modelSpace = acTrans.GetObject(SymbolUtilityServices.GetBlockModelSpaceId(acCurDb), OpenMode.ForRead, false) as BlockTableRecord;
                 // Model space is walked once; anything neither a block reference nor an alignment
                 // is skipped.
-                foreach (var objectId in acBlkTbl)
+                foreach (var objectId in modelSpace)
                 {
-                    DBObject blkRefObj = acTrans.GetObject(objectId, OpenMode.ForRead);
-                    if (blkRefObj is BlockReference)
+                    DBObject dbObject = acTrans.GetObject(objectId, OpenMode.ForRead);
+                    if (dbObject is BlockReference)
                     {
                         // DataContainer.Add decides from the object which list receives it.
-                        dataContainer.Add(blkRefObj);
+                        dataContainer.Add(dbObject);
                     }
-                    if (blkRefObj is Alignment)
+                    if (dbObject is Alignment)
                     {
-                        dataContainer.Add(blkRefObj);
+                        dataContainer.Add(dbObject);
                     }
                 }
 
@@ -38,8 +38,8 @@ namespace Autodesk.Consulting.Civil3D.Barriers.Data
                 dataContainer._blockTerminalList = dataContainer._blockTerminalList.GroupBy(i => i.Name).Select(j => j.First()).ToList();
 
                 // Every layer in the table is read, including ones no entity uses.
-                var layerDictionary = acTrans.GetObject(acCurDb.LayerTableId, OpenMode.ForRead) as LayerTable;
-                foreach (var layerId in layerDictionary)
+                var layerTable = acTrans.GetObject(acCurDb.LayerTableId, OpenMode.ForRead) as LayerTable;
+                foreach (var layerId in layerTable)
                 {
                     var acLyrTblRec = acTrans.GetObject(layerId, OpenMode.ForRead) as LayerTableRecord;
                     dataContainer.Add(acLyrTblRec);

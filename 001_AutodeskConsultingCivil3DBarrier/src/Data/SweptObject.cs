@@ -83,14 +83,14 @@ namespace Autodesk.Consulting.Civil3D.Barriers.Data
                 SweepObjectPolyLHS.Layer = barrier.Layer;
 
                 // Rotate to LHS if required
-                var _ccsws = ed.CurrentUserCoordinateSystem;
-                CoordinateSystem3d _cords = _ccsws.CoordinateSystem3d;
+                var ucs = ed.CurrentUserCoordinateSystem;
+                CoordinateSystem3d coordinateSystem = ucs.CoordinateSystem3d;
                 if (barrier.FlipProfile == false)
                 {
                     // A half turn about the UCS Z axis through the origin negates both X and Y, so
                     // vertex 0 at (0.081, 0.3689) moves to (-0.081, -0.3689). With FlipProfile
                     // true the profile stays as listed.
-                    SweepObjectPolyLHS.TransformBy(Matrix3d.Rotation(System.Math.PI, _cords.Zaxis, new Point3d(0, 0, 0)));
+                    SweepObjectPolyLHS.TransformBy(Matrix3d.Rotation(System.Math.PI, coordinateSystem.Zaxis, new Point3d(0, 0, 0)));
                 }
 
                 // Closing joins vertex 23 back to vertex 0 so the sweep gets a closed outline.
@@ -130,11 +130,11 @@ namespace Autodesk.Consulting.Civil3D.Barriers.Data
                 SweepObjectPolyRHS.AddVertexAt(23, new Point2d(-81.0 / 1000, 374.0 / 1000), 0, 0, 0);
                 SweepObjectPolyRHS.Layer = barrier.Layer;
 
-                var _ccsws = ed.CurrentUserCoordinateSystem;
-                CoordinateSystem3d _cords = _ccsws.CoordinateSystem3d;
+                var ucs = ed.CurrentUserCoordinateSystem;
+                CoordinateSystem3d coordinateSystem = ucs.CoordinateSystem3d;
                 if (barrier.FlipProfile == false)
                 {
-                    SweepObjectPolyRHS.TransformBy(Matrix3d.Rotation(System.Math.PI, _cords.Zaxis, new Point3d(0, 0, 0)));
+                    SweepObjectPolyRHS.TransformBy(Matrix3d.Rotation(System.Math.PI, coordinateSystem.Zaxis, new Point3d(0, 0, 0)));
                 }
 
                 SweepObjectPolyRHS.Closed = true;
@@ -162,16 +162,9 @@ namespace Autodesk.Consulting.Civil3D.Barriers.Data
             acBlkTblRec.AppendEntity(acPoly3D);
             acTrans.AddNewlyCreatedDBObject(acPoly3D, true);
 
-            Point3dCollection _ptcol = new Point3dCollection();
-
-            foreach (Point3d item in ptCollection)
+            foreach (Point3d pt in ptCollection)
             {
-                _ptcol.Add(item);
-            }
-
-            foreach (object pt in _ptcol)
-            {
-                using (PolylineVertex3d acVertex = new PolylineVertex3d((Point3d)pt))
+                using (PolylineVertex3d acVertex = new PolylineVertex3d(pt))
                 {
                     acPoly3D.AppendVertex(acVertex);
                     acTrans.AddNewlyCreatedDBObject(acVertex, true);
@@ -204,51 +197,51 @@ namespace Autodesk.Consulting.Civil3D.Barriers.Data
                 Point3d ptDisplace = new Point3d(0, 0, 0);
 
                 // First wire
-                Entity acSolidBase = acSolid.Clone() as Entity;
+                Entity firstWire = acSolid.Clone() as Entity;
                 // The wires sit 0.48, 0.56, 0.64 and 0.72 above the path along world Z, 0.08
                 // apart. Because ptDisplace is the origin, the vector to (0, 0, 0.48) is the
                 // displacement itself.
                 Vector3d vecPoint = ptDisplace.GetVectorTo(new Point3d(0,0,0.48));
-                acSolidBase.TransformBy(Matrix3d.Displacement(vecPoint));
+                firstWire.TransformBy(Matrix3d.Displacement(vecPoint));
 
                 // Second wire
-                Entity acSolidBase2 = acSolid.Clone() as Entity;
+                Entity secondWire = acSolid.Clone() as Entity;
                 vecPoint = ptDisplace.GetVectorTo(new Point3d(0, 0, 0.56));
-                acSolidBase2.TransformBy(Matrix3d.Displacement(vecPoint));
+                secondWire.TransformBy(Matrix3d.Displacement(vecPoint));
 
                 // Third wire
-                Entity acSolidBase4 = acSolid.Clone() as Entity;
+                Entity thirdWire = acSolid.Clone() as Entity;
                 vecPoint = ptDisplace.GetVectorTo(new Point3d(0, 0, 0.64));
-                acSolidBase4.TransformBy(Matrix3d.Displacement(vecPoint));
+                thirdWire.TransformBy(Matrix3d.Displacement(vecPoint));
 
                 // Fourth wire
-                Entity acSolidBase5 = acSolid.Clone() as Entity;
+                Entity fourthWire = acSolid.Clone() as Entity;
                 vecPoint = ptDisplace.GetVectorTo(new Point3d(0, 0, 0.72));
-                acSolidBase5.TransformBy(Matrix3d.Displacement(vecPoint));
+                fourthWire.TransformBy(Matrix3d.Displacement(vecPoint));
                 
                 // Each clone is a new object and has to be added to model space and the
                 // transaction to be kept.
-                acBlkTblRec.AppendEntity(acSolidBase);
-                acTrans.AddNewlyCreatedDBObject(acSolidBase, true);
+                acBlkTblRec.AppendEntity(firstWire);
+                acTrans.AddNewlyCreatedDBObject(firstWire, true);
                 
-                acBlkTblRec.AppendEntity(acSolidBase2);
-                acTrans.AddNewlyCreatedDBObject(acSolidBase2, true);
+                acBlkTblRec.AppendEntity(secondWire);
+                acTrans.AddNewlyCreatedDBObject(secondWire, true);
 
-                acBlkTblRec.AppendEntity(acSolidBase4);
-                acTrans.AddNewlyCreatedDBObject(acSolidBase4, true);
+                acBlkTblRec.AppendEntity(thirdWire);
+                acTrans.AddNewlyCreatedDBObject(thirdWire, true);
 
-                acBlkTblRec.AppendEntity(acSolidBase5);
-                acTrans.AddNewlyCreatedDBObject(acSolidBase5, true);
+                acBlkTblRec.AppendEntity(fourthWire);
+                acTrans.AddNewlyCreatedDBObject(fourthWire, true);
 
-                acSolidBase.Layer = barrier.Layer;
-                acSolidBase2.Layer = barrier.Layer;
-                acSolidBase4.Layer = barrier.Layer;
-                acSolidBase5.Layer = barrier.Layer;
+                firstWire.Layer = barrier.Layer;
+                secondWire.Layer = barrier.Layer;
+                thirdWire.Layer = barrier.Layer;
+                fourthWire.Layer = barrier.Layer;
 
-                XData.AddXDataToObject(acSolidBase, XData.XDataAppName, XData.XDataValue);
-                XData.AddXDataToObject(acSolidBase2, XData.XDataAppName, XData.XDataValue);
-                XData.AddXDataToObject(acSolidBase4, XData.XDataAppName, XData.XDataValue);
-                XData.AddXDataToObject(acSolidBase5, XData.XDataAppName, XData.XDataValue);
+                XData.AddXDataToObject(firstWire, XData.XDataAppName, XData.XDataValue);
+                XData.AddXDataToObject(secondWire, XData.XDataAppName, XData.XDataValue);
+                XData.AddXDataToObject(thirdWire, XData.XDataAppName, XData.XDataValue);
+                XData.AddXDataToObject(fourthWire, XData.XDataAppName, XData.XDataValue);
 
                 // delete the wire swept object
                 acSolid.Erase();
@@ -309,8 +302,6 @@ namespace Autodesk.Consulting.Civil3D.Barriers.Data
             Document doc = Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument;
             Autodesk.AutoCAD.DatabaseServices.Database db = doc.Database;
             Editor ed = doc.Editor;
-            ObjectId _objShape = objShape;
-            ObjectId _objPath = objPath;
 
             using (Transaction tr = db.TransactionManager.StartTransaction())
             {
@@ -318,8 +309,8 @@ namespace Autodesk.Consulting.Civil3D.Barriers.Data
                 try
                 {
                     // Open the shape and the sweeping path
-                    Entity shapeObj = tr.GetObject(_objShape, OpenMode.ForRead) as Entity;
-                    Curve pathObj = tr.GetObject(_objPath, OpenMode.ForRead) as Curve;
+                    Entity shapeObj = tr.GetObject(objShape, OpenMode.ForRead) as Entity;
+                    Curve pathObj = tr.GetObject(objPath, OpenMode.ForRead) as Curve;
 
 
                     // The as casts give null when the shape is not an Entity or the path is not a
@@ -345,15 +336,12 @@ namespace Autodesk.Consulting.Civil3D.Barriers.Data
 
                     solid.CreateSweptSolid(shapeObj, pathObj, builder.ToSweepOptions());
 
-                    var solidToReturn = solid as Entity;
-
-
                     // Add the new object to the block table record and the transaction
                     BlockTable blockTable = tr.GetObject(db.BlockTableId, OpenMode.ForRead) as BlockTable;
                     BlockTableRecord blockTableRec = tr.GetObject(blockTable[BlockTableRecord.ModelSpace], OpenMode.ForWrite) as BlockTableRecord;
 
-                    blockTableRec.AppendEntity(solidToReturn);
-                    tr.AddNewlyCreatedDBObject(solidToReturn, true);
+                    blockTableRec.AppendEntity(solid);
+                    tr.AddNewlyCreatedDBObject(solid, true);
 
                     // When this is called inside the caller's transaction the commit is nested, so
                     // the solid becomes permanent only when the outer transaction commits.
