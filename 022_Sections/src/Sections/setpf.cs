@@ -8,13 +8,12 @@ using System.Collections.Generic;
 using app = Autodesk.AutoCAD.ApplicationServices.Core.Application;
 using Core = Autodesk.AutoCAD.ApplicationServices.Core;
 using acDbg = Autodesk.AutoCAD.DatabaseServices;
-using acDbgame = Autodesk.AutoCAD.DatabaseServices;
 
 namespace Sections
 {
     public partial class Setpf : Form
     {
-        public PromptSelectionResult Secresssss;
+        public PromptSelectionResult SectionSelection;
         public Setpf()
         {
             InitializeComponent();
@@ -26,7 +25,7 @@ namespace Sections
         }
 
 
-        public void PFselID(ref int PFselID, ref int ALselID, ref PromptSelectionResult secress2)
+        public void PFselID(ref int PFselID, ref int ALselID, ref PromptSelectionResult sectionSelection)
         {
 
             // Either index is -1 when nothing is selected. ALselID is the picked alignment's
@@ -34,7 +33,7 @@ namespace Sections
             PFselID = LSbox2.SelectedIndex;
             ALselID = comboBox1.SelectedIndex < 0 ? -1 : (int)comboBox1.Tag;
 
-            secress2 = Secresssss;
+            sectionSelection = SectionSelection;
 
         }
 
@@ -70,8 +69,8 @@ namespace Sections
 
             Editor ed = Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument.Editor;
 
-            var Civdoc = Autodesk.Civil.ApplicationServices.CivilApplication.ActiveDocument;
-            Autodesk.AutoCAD.DatabaseServices.Database adb = Core.Application.DocumentManager.MdiActiveDocument.Database;
+            var civilDoc = Autodesk.Civil.ApplicationServices.CivilApplication.ActiveDocument;
+            Autodesk.AutoCAD.DatabaseServices.Database db = Core.Application.DocumentManager.MdiActiveDocument.Database;
 
             PromptEntityOptions opts = new PromptEntityOptions("\nSelect an Alignment");
             opts.SetRejectMessage("\nObject must be an alignment.");
@@ -83,35 +82,35 @@ namespace Sections
             ObjectId objId = result.ObjectId;
 
 
-            using (Autodesk.AutoCAD.DatabaseServices.Transaction acTrans = adb.TransactionManager.StartTransaction())
+            using (Autodesk.AutoCAD.DatabaseServices.Transaction acTrans = db.TransactionManager.StartTransaction())
             {
                 try
                 {
                     var align = acTrans.GetObject(objId, OpenMode.ForRead) as Autodesk.Civil.DatabaseServices.Alignment;
                     comboBox1.Items.Add(align.Name);
-                    comboBox1.Tag = Civdoc.GetAlignmentIds().IndexOf(objId);
+                    comboBox1.Tag = civilDoc.GetAlignmentIds().IndexOf(objId);
                     comboBox1.SelectedIndex = 0;
 
                     if (align.GetProfileIds() == null) { return; }
 
-                    ObjectIdCollection myObjIDcoll = align.GetProfileIds();
+                    ObjectIdCollection profileIds = align.GetProfileIds();
 
-                    List<string> myList = new List<string>();
+                    List<string> profileNames = new List<string>();
 
-                    for (int i = 0; i < myObjIDcoll.Count; i++)
+                    for (int i = 0; i < profileIds.Count; i++)
                     {
 
-                        var pfL = acTrans.GetObject(align.GetProfileIds()[i], OpenMode.ForWrite) as Autodesk.Civil.DatabaseServices.Profile;
+                        var profile = acTrans.GetObject(align.GetProfileIds()[i], OpenMode.ForWrite) as Autodesk.Civil.DatabaseServices.Profile;
 
 
-                        myList.Add(pfL.Name);
+                        profileNames.Add(profile.Name);
 
                     }
 
 
                     // Names are added in GetProfileIds order, so a LSbox2 index points to the same
                     // position in that collection.
-                    LSbox2.Items.AddRange(myList.ToArray());
+                    LSbox2.Items.AddRange(profileNames.ToArray());
 
                 }
                 catch (System.Exception ex)
@@ -141,55 +140,55 @@ namespace Sections
 
             Editor ed = app.DocumentManager.MdiActiveDocument.Editor;
 
-            var Civdoc = Autodesk.Civil.ApplicationServices.CivilApplication.ActiveDocument;
-            Autodesk.AutoCAD.DatabaseServices.Database adb = Core.Application.DocumentManager.MdiActiveDocument.Database;
+            var civilDoc = Autodesk.Civil.ApplicationServices.CivilApplication.ActiveDocument;
+            Autodesk.AutoCAD.DatabaseServices.Database db = Core.Application.DocumentManager.MdiActiveDocument.Database;
 
 
 
-            PromptSelectionOptions Psec = new PromptSelectionOptions();
+            PromptSelectionOptions selectionOptions = new PromptSelectionOptions();
             // An object picked twice is listed only once.
-            Psec.AllowDuplicates = false;
-            Psec.AllowSubSelections = true;
+            selectionOptions.AllowDuplicates = false;
+            selectionOptions.AllowSubSelections = true;
 
-            PromptSelectionResult Secresss = ed.GetSelection(Psec);
+            PromptSelectionResult selection = ed.GetSelection(selectionOptions);
 
-            if (Secresss.Status != PromptStatus.OK) return;
+            if (selection.Status != PromptStatus.OK) return;
             // The whole selection is kept for the caller, including objects that are not sections.
             // A cancelled prompt returns above and leaves the previous selection and its list.
             LSbox1.Items.Clear();
-            Secresssss = Secresss;
+            SectionSelection = selection;
 
-            using (Autodesk.AutoCAD.DatabaseServices.Transaction acTrans = adb.TransactionManager.StartTransaction())
+            using (Autodesk.AutoCAD.DatabaseServices.Transaction acTrans = db.TransactionManager.StartTransaction())
             {
 
                 try
                 {
-                    double[] Sta = new double[Secresss.Value.Count];
-                    int p = 0;
-                    string Bname = "";
-                    List<string> SecLIST = new List<string>();
-                    for (int i = 0; i < Secresss.Value.Count; i++)
+                    double[] stations = new double[selection.Value.Count];
+                    int sectionCount = 0;
+                    string label = "";
+                    List<string> labels = new List<string>();
+                    for (int i = 0; i < selection.Value.Count; i++)
                     {
-                        ObjectId objID = Secresss.Value[i].ObjectId;
+                        ObjectId objID = selection.Value[i].ObjectId;
 
 
 
                         var sec = acTrans.GetObject(objID, OpenMode.ForRead) as Autodesk.Civil.DatabaseServices.Section;
                         if(sec==null){}else{
-                        // p counts only objects that are sections, so list numbers stay
-                        // consecutive. Sta is indexed by i, so slots for non-section objects stay
+                        // sectionCount counts only objects that are sections, so list numbers stay
+                        // consecutive. stations is indexed by i, so slots for non-section objects stay
                         // 0.
-                        p = p + 1;
+                        sectionCount = sectionCount + 1;
                          Autodesk.Civil.DatabaseServices.SectionPointCollection secpts = sec.SectionPoints;
-                        Sta[i] = sec.Station;
+                        stations[i] = sec.Station;
 
                         // Metres within the kilometre, giving labels like 12345.678 ->
                         // "12+345.678". The metres are not zero-padded (1005.5 -> "1+5.500"), and
                         // a negative station floors down (-250 -> "-1+750.000").
-                        double rem2 = Sta[i] - System.Math.Floor(Sta[i] / 1000) * 1000;
+                        double metres = stations[i] - System.Math.Floor(stations[i] / 1000) * 1000;
                         
-                            Bname = Convert.ToString(p) + "   STA =" + Convert.ToString(System.Math.Floor(Sta[i] / 1000)) + "+" + rem2.ToString("F3");
-                        SecLIST.Add(Convert.ToString(Bname));
+                            label = Convert.ToString(sectionCount) + "   STA =" + Convert.ToString(System.Math.Floor(stations[i] / 1000)) + "+" + metres.ToString("F3");
+                        labels.Add(label);
                         }
 
 
@@ -197,9 +196,9 @@ namespace Sections
 
 
                     }
-                    for (int i = 0; i < SecLIST.Count; i++)
+                    for (int i = 0; i < labels.Count; i++)
                     {
-                        LSbox1.Items.Add(SecLIST[i]);
+                        LSbox1.Items.Add(labels[i]);
                     }
 
                 }
