@@ -61,7 +61,7 @@ namespace Rendarex.SelneLor.Civil.Model
 				if (entity is AlignmentArc arc)
 				{
 					row.StartStation = StationType.PC;
-					row.EndStationStation = StationType.FC;
+					row.EndStation = StationType.FC;
 					row.Cuerda = arc.ChordLength;
 					row.ST = arc.Radius * Math.Tan(arc.Delta / 2);
 					row.PI = arc.StartStation + row.ST;
@@ -69,7 +69,7 @@ namespace Rendarex.SelneLor.Civil.Model
 				else
 				{
 					row.StartStation = i > 0 && entities[i - 1] is AlignmentArc ? StationType.FC : StationType.PST;
-					row.EndStationStation = i + 1 < entities.Count && entities[i + 1] is AlignmentArc ? StationType.PC : StationType.PST;
+					row.EndStation = i + 1 < entities.Count && entities[i + 1] is AlignmentArc ? StationType.PC : StationType.PST;
 				}
 				rows.Add(row);
 			}

@@ -13,7 +13,7 @@ namespace Rendarex.SelneLor.Civil.Model
     {
 		#region Propiedades
 		public StationType StartStation;
-		public StationType EndStationStation;
+		public StationType EndStation;
 		public double PI, Est, Pv, V, Cuerda, ST;
 
 		public override Handle Handle => (Parent as Alignment).Handle;
@@ -38,7 +38,7 @@ namespace Rendarex.SelneLor.Civil.Model
 			Rumbo = string.Empty;
 			Distancia = double.NaN;
 			StartStation= StationType.PST;
-			EndStationStation = StationType.PST;
+			EndStation = StationType.PST;
 		}
 		#endregion
 
@@ -66,7 +66,7 @@ namespace Rendarex.SelneLor.Civil.Model
 			get
 			{
 				string dist;
-				string v = FormatStation(EndStationStation, V);
+				string v = FormatStation(EndStation, V);
 				// Zero distance gives an empty cell. A NaN chord means a tangent, so only the
 				// distance is shown. Otherwise it is a curve, and the cell also gets Lc (chord)
 				// and ST on separate lines.
@@ -95,7 +95,7 @@ namespace Rendarex.SelneLor.Civil.Model
 				// vertex, Y, X. Y comes before X.
 				return new string[] {
 					FormatStation(StartStation, Est),
-					FormatStation(EndStationStation, Pv),
+					FormatStation(EndStation, Pv),
 					UseAzimuth ? Azimut : Rumbo,
 					dist,v,
 					StringUtility.FormatNumber(Y, NumOfDecimals),

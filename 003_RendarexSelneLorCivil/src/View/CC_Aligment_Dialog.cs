@@ -50,9 +50,9 @@ namespace Rendarex.SelneLor.Civil.View {
                         // Only Alignment entities are accepted by the picker.
                         if (picker.Entity(new[] { typeof(Alignment) }, out var entitySelected, ""))
                         {
-                            Alignment selectedSurface = entitySelected as Alignment;
+                            Alignment selectedAlignment = entitySelected as Alignment;
 
-                            return selectedSurface;
+                            return selectedAlignment;
                         }
                         else return null;
 
@@ -81,8 +81,8 @@ namespace Rendarex.SelneLor.Civil.View {
 
                     if (picker.Point(out var point, ""))
                     {
-                        var c = new Table_CC_Aligment(opts);
-                        c.Draw(point);
+                        var table = new Table_CC_Aligment(opts);
+                        table.Draw(point);
                     }
 
                     // The drawing is regenerated even when no insertion point was picked.

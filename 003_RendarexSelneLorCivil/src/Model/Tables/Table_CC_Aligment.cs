@@ -69,7 +69,7 @@ namespace Rendarex.SelneLor.Civil.Model.Tables
                 "Column5A",
                 "Column5B" };
             // Empty entries sit under merged cells, so they must stay in the same position.
-            var name_columms = new string[] {
+            var columnNames = new string[] {
                 Resources.CC_Aligment_Res.Column_Lado,
                 string.Empty,
                 opt.IsAzimuth ?  Resources.CC_Aligment_Res.Column_Azimut :Resources.CC_Aligment_Res.Column_Rumbo,
@@ -77,7 +77,7 @@ namespace Rendarex.SelneLor.Civil.Model.Tables
                 Resources.CC_Aligment_Res.Column_Vertex,
                 Resources.CC_Aligment_Res.Column_Coords,
                 string.Empty };
-            var tableData = new Table(CC_Aligment_Res.Title, header, name_columms);
+            var tableData = new Table(CC_Aligment_Res.Title, header, columnNames);
             // The sub-header row must be added before the data rows so that it becomes row 2.
             tableData.AddRow(new string[] {
                 CC_Aligment_Res.SubColumn_Est,
