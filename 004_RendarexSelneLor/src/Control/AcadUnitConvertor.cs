@@ -50,20 +50,20 @@ namespace Rendarex.SelneLor.Control
         {
             // The quadrant comes from the angle itself, and the remainder becomes the angle from
             // the north-south axis; 30 gives N 60 E, 200 gives S 70 W and 90.5 gives N 0.5 W.
-            double intDegrees = degrees;
+            double angle = degrees;
 
-            if ( !( intDegrees > 90 ) )
+            if ( !( angle > 90 ) )
                 degrees = 90 - degrees;
-            else if ( intDegrees > 90 && !( intDegrees > 180 ) )
+            else if ( angle > 90 && !( angle > 180 ) )
                 degrees = degrees - 90;
-            else if ( intDegrees > 180 && !( intDegrees > 270 ) )
+            else if ( angle > 180 && !( angle > 270 ) )
                 degrees = 270 - degrees;
             else
                 degrees = degrees - 270;
 
             degrees = Math.Abs( degrees ); // Change negative angles into positives
 
-            return intDegrees.ToGeographicCoordinates( degrees.ToSexagesimal() );
+            return angle.ToGeographicCoordinates( degrees.ToSexagesimal() );
         }
 
         /// <summary>
@@ -119,28 +119,28 @@ namespace Rendarex.SelneLor.Control
         /// <summary>
         /// Complete a sample from a INT coordinates and sexagesimal numbers
         /// </summary>
-        public static string ToGeographicCoordinates( this double intDegrees, string sexagesimalDegrees )
+        public static string ToGeographicCoordinates( this double angle, string sexagesimalDegrees )
         {
             string ACAD_Angle = string.Empty;
 
             // The checks run in order: only an angle of exactly 90 or 270, a side running due
             // north or south, ends with a lone N or S.
-            if ( intDegrees >= 0 && !( intDegrees > 90 ) )
+            if ( angle >= 0 && !( angle > 90 ) )
                 ACAD_Angle = string.Format(" N {0} E ", sexagesimalDegrees); // Y + e E
             
-            if ( intDegrees == 90 )
+            if ( angle == 90 )
                 ACAD_Angle = string.Format(" N {0}   ", sexagesimalDegrees);
             
-            if ( intDegrees > 90 && !( intDegrees > 180 ) )
+            if ( angle > 90 && !( angle > 180 ) )
                 ACAD_Angle = string.Format(" N {0} W ", sexagesimalDegrees); // Y - w W
             
-            if ( intDegrees > 180 && !( intDegrees > 270 ) )
+            if ( angle > 180 && !( angle > 270 ) )
                 ACAD_Angle = string.Format(" S {0} W ", sexagesimalDegrees); // -Y - w W
             
-            if ( intDegrees == 270 )
+            if ( angle == 270 )
                 ACAD_Angle = string.Format(" S {0}   ", sexagesimalDegrees);
             
-            if ( intDegrees > 270 )
+            if ( angle > 270 )
                 ACAD_Angle = string.Format(" S {0} E ", sexagesimalDegrees); // -Y + e E
             
             return ACAD_Angle;

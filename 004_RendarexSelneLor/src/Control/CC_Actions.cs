@@ -4,7 +4,7 @@ using Autodesk.AutoCAD.Geometry;
 
 using NC                        = Rendarex.SelneLor;
 using Runtime                   = Rendarex.SelneLor.Runtime;
-using CLIP                      = Rendarex.SelneLor.Resources.Notices;
+using Notices                   = Rendarex.SelneLor.Resources.Notices;
 
 #endregion
 
@@ -33,7 +33,7 @@ namespace Rendarex.SelneLor.Control
                             {
                                 Point3d pt;
                                 Control.Picker picker
-                                    = new Control.Picker( CLIP.SelPt_Est, false );
+                                    = new Control.Picker( Notices.SelPt_Est, false );
 
                                 if ( picker.Point( out pt, "" ) )
                                     return pt;
@@ -45,8 +45,7 @@ namespace Rendarex.SelneLor.Control
                 );
 
             // Every picked point is checked, and on failure the returned point is the origin.
-            Point3d ret = opt.ValidateEst( addWrapper.Run () );
-            return ret;
+            return opt.ValidateEst( addWrapper.Run () );
         }
 
         /// <summary>
@@ -65,7 +64,7 @@ namespace Rendarex.SelneLor.Control
                             {
                                 Point3d pt;
                                 Control.Picker picker
-                                    = new Control.Picker( CLIP.SelPt_PV, false );
+                                    = new Control.Picker( Notices.SelPt_PV, false );
 
                                 if ( picker.Point( out pt, "" ) )
                                     return pt;
@@ -74,8 +73,7 @@ namespace Rendarex.SelneLor.Control
                     )
                 );
 
-            Point3d ret = opt.ValidatePV( addWrapper.Run() );
-            return ret;
+            return opt.ValidatePV( addWrapper.Run() );
         }
     }
 }

@@ -41,9 +41,9 @@ namespace Rendarex.SelneLor.Control
             pl.Closed = true;
 
             // Dibujado con transacción
-            var ent = new TransactionWrapper<Entity, ObjectIdCollection>(DrawerTransactions.DrawEntityTransaction);
+            var drawWrapper = new TransactionWrapper<Entity, ObjectIdCollection>(DrawerTransactions.DrawEntityTransaction);
             // The result holds one id per appended entity, in input order.
-            var idCollection = ent.Run(pl);
+            var idCollection = drawWrapper.Run(pl);
 
             // si es que se dibuja entonces el primer elemento del grillado pasa a ser el objectid de la polilinea delimitadora del plano
             return idCollection.Count > 0 ? idCollection[0] : new ObjectId();
@@ -53,9 +53,9 @@ namespace Rendarex.SelneLor.Control
 
         internal static ObjectIdCollection Entity(params Entity[] ents)
         {
-            var ent = new TransactionWrapper<Entity, ObjectIdCollection>(DrawerTransactions.DrawEntityTransaction);
+            var drawWrapper = new TransactionWrapper<Entity, ObjectIdCollection>(DrawerTransactions.DrawEntityTransaction);
 
-            return ent.Run(ents);
+            return drawWrapper.Run(ents);
         }
 
         /// <summary>

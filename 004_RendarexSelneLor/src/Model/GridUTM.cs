@@ -196,11 +196,11 @@ namespace Rendarex.SelneLor.Model
 
             for (int i = 0; i <= this.ColumnCount; i++)
             {
-                double posY = Min.X + i * Size;
-                this.AddText(ref entList, String.Format(format2, posY), new AcadGeo.Point3d(posY, Min.Y, 0), Math.PI / 2);
+                double posX = Min.X + i * Size;
+                this.AddText(ref entList, String.Format(format2, posX), new AcadGeo.Point3d(posX, Min.Y, 0), Math.PI / 2);
 
-                line = new Line(new AcadGeo.Point3d(posY, Min.Y, 0),
-                               new AcadGeo.Point3d(posY, Max.Y, 0));
+                line = new Line(new AcadGeo.Point3d(posX, Min.Y, 0),
+                               new AcadGeo.Point3d(posX, Max.Y, 0));
                 line.Layer = this.Layer.Name;
                 entList.Add(line);
             }

@@ -8,7 +8,7 @@ using System.Windows.Forms;
 #region Own namespaces
 
 using NC          = Rendarex.SelneLor;
-using CLIP        = Rendarex.SelneLor.Resources.Notices;
+using Notices     = Rendarex.SelneLor.Resources.Notices;
 
 #endregion
 
@@ -20,7 +20,7 @@ namespace Rendarex.SelneLor.Model.CC
         {
             Entity entPol;
             NC.Control.Picker picker
-                = new NC.Control.Picker ( CLIP.SelEntity + "polilínea", false);
+                = new NC.Control.Picker ( Notices.SelEntity + "polilínea", false);
             
             bool result = picker.Entity( new System.Type[] { typeof( Polyline )}, out entPol, "");
             
@@ -245,12 +245,12 @@ namespace Rendarex.SelneLor.Model.CC
             
             // A bulge is the tangent of a quarter of the included angle, so four times its
             // arctangent gives that angle; a bulge of 1 yields π, a semicircle.
-            double bulge                    // Included angle of the arc.
+            double includedAngle            // Included angle of the arc.
                 = 4 * Math.Atan( Math.Abs(Pl.GetBulgeAt(plIndex)));
             
             // The arc length equals the included angle in radians times the radius; its absolute
             // value keeps clockwise arcs positive.
-            return bulge * arc.Radius;
+            return includedAngle * arc.Radius;
         }
 
         private void ExtractFromLineSegment( ref CC_Row row, Point2d p0, Point2d pn )
