@@ -84,7 +84,7 @@ namespace Rendarex.TelriTec.Reports.Core.Model {
 		/// isConvex is false, K is treated as concave.
 		/// </summary>
 		public static SlopeElementRow VertexCurveRow(int vIndex, double distance, double curveLength, double elevation, double K, bool isConvex = false) {
-			SlopeElementRow ser = new SlopeElementRow() {
+			SlopeElementRow row = new SlopeElementRow() {
 				VertexName = string.Format("V-{0}", vIndex),
 				DistanceTotal = distance,
 				CurveLength = curveLength,
@@ -92,13 +92,13 @@ namespace Rendarex.TelriTec.Reports.Core.Model {
 			};
 
 			if(isConvex) {
-				ser.ConvexK = K;
+				row.ConvexK = K;
 			}
 			else {
-				ser.ConcaveK = K;
+				row.ConcaveK = K;
 			}
 
-			return ser;
+			return row;
 		}
 
 		/// <summary>

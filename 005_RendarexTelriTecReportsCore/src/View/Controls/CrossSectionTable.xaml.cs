@@ -75,7 +75,7 @@ namespace Rendarex.TelriTec.Reports.Core.View.Controls
             if (this.entry_count > 0)
             {
                 this.entry_progress++;
-                double progress = (double)entry_progress / (double)entry_count;
+                double progress = (double)entry_progress / entry_count;
                 progress *= 100;
                 this.tag_progress.Text = string.Format("Cargando {2:N2}% ({0}/{1})...", entry_progress, entry_count, progress);
                 if (this.entry_progress >= this.entry_count)
@@ -135,7 +135,7 @@ namespace Rendarex.TelriTec.Reports.Core.View.Controls
         /// </summary>
         public CivilCurvaMasa[] CivilReport()
         {
-            var l = new List<CivilCurvaMasa>();
+            var points = new List<CivilCurvaMasa>();
             foreach (VFEntry entry in this.List.Items)
             {
                 double st;
@@ -144,9 +144,9 @@ namespace Rendarex.TelriTec.Reports.Core.View.Controls
                 st = entry.Parent == null ? entry.Station : entry.Parent.Station;
                 off = entry.LeftOrientation ? entry.Distance * -1 : entry.Distance;
                 el = entry.Parent == null ? entry.Elevation + entry.Desnivel : entry.Parent.Elevation + entry.Desnivel;
-                l.Add(new CivilCurvaMasa() { Station = st, Offset = off, Elevation = el });
+                points.Add(new CivilCurvaMasa() { Station = st, Offset = off, Elevation = el });
             }
-            return l.ToArray();
+            return points.ToArray();
         }
         #region UI
         private void OnPaste(object sender, DataObjectPastingEventArgs e)

@@ -52,17 +52,17 @@ namespace Rendarex.TelriTec.Reports.Core.View.Windows {
                 {
                     FileInfo file = new FileInfo(pth);
                     List<VFEntry> parsedList = null;
-                    IVFParsable p = null;
+                    IVFParsable parser = null;
                     // The extension is matched by substring, ignoring case, with VF tried before
-                    // CSV; any other extension leaves p null and nothing is loaded.
-                    if (file.Extension.ToUpper().Contains("VF")) { p = new VFParser(pth); }
-                    else if (file.Extension.ToUpper().Contains("CSV")) { p = new CSVVFParser(pth); }
-                    if (p != null)
+                    // CSV; any other extension leaves parser null and nothing is loaded.
+                    if (file.Extension.ToUpper().Contains("VF")) { parser = new VFParser(pth); }
+                    else if (file.Extension.ToUpper().Contains("CSV")) { parser = new CSVVFParser(pth); }
+                    if (parser != null)
                     {
                         // Parse must run before Content is read; a parse or fill exception ends up
                         // in the message shown below.
-                        p.Parse();
-                        parsedList = p.Content;
+                        parser.Parse();
+                        parsedList = parser.Content;
                         await this.table.Fill(parsedList);
                     }
                 }

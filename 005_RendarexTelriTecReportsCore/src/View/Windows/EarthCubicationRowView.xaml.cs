@@ -25,7 +25,7 @@ namespace Rendarex.TelriTec.Reports.Core.View.Windows {
         /// The lists are only enumerated when the window loads. The material and mass-haul
         /// dictionaries are keyed by the sample line group's ObjectId.
         /// </summary>
-        public EarthCubicationRowView(IEnumerable<EntityNameItem> entities,
+        public EarthCubicationRowView(IEnumerable<EntityNameItem> corridors,
                                     IOrderedEnumerable<EntityNameItem> alignments,
                                     IEnumerable<EntityNameItem> smpLineGrps,
                                     Dictionary<ObjectId, string[]> materialList,
@@ -35,7 +35,7 @@ namespace Rendarex.TelriTec.Reports.Core.View.Windows {
             SampleLinesGroups = smpLineGrps;
             MaterialList = materialList;
             MassHaulViews = massHauls;
-            Entities = entities;
+            Corridors = corridors;
             this.InitializeComponent();
         }
         #endregion
@@ -85,7 +85,7 @@ namespace Rendarex.TelriTec.Reports.Core.View.Windows {
         private void MetroWindow_Loaded(object sender, RoutedEventArgs e)
         {
             this.tableHeader.ReportTitle = "CUBICACIÓN DE TIERRAS";
-            foreach (EntityNameItem item in this.Entities) { this.listOfCorridors.Items.Add(item); }
+            foreach (EntityNameItem item in this.Corridors) { this.listOfCorridors.Items.Add(item); }
             foreach (EntityNameItem item in this.Alignments) { this.listOfAlignments.Items.Add(item); }
             foreach(EntityNameItem item in this.SampleLinesGroups) { this.listOfLineGroups.Items.Add(item); }
             if (this.listOfCorridors.Items.Count > 0) this.listOfCorridors.SelectedIndex = 0;
@@ -102,10 +102,10 @@ namespace Rendarex.TelriTec.Reports.Core.View.Windows {
             this.listOfMassHaul.Items.Clear();
             if(this.listOfLineGroups.SelectedIndex != -1)
             {
-                EntityNameItem sampleLine = this.listOfLineGroups.SelectedItem as EntityNameItem;
-                if (this.MaterialList.ContainsKey(sampleLine.Entity.Id)) this.MaterialList[sampleLine.Entity.Id].ToList().ForEach(x => this.listOfMaterials.Items.Add(x));
+                EntityNameItem sampleLineGroup = this.listOfLineGroups.SelectedItem as EntityNameItem;
+                if (this.MaterialList.ContainsKey(sampleLineGroup.Entity.Id)) this.MaterialList[sampleLineGroup.Entity.Id].ToList().ForEach(x => this.listOfMaterials.Items.Add(x));
                 else this.listOfMaterials.Items.Add("Ninguno");
-                if (this.MassHaulViews.ContainsKey(sampleLine.Entity.Id)) this.MassHaulViews[sampleLine.Entity.Id].ToList().ForEach(x => this.listOfMassHaul.Items.Add(x));
+                if (this.MassHaulViews.ContainsKey(sampleLineGroup.Entity.Id)) this.MassHaulViews[sampleLineGroup.Entity.Id].ToList().ForEach(x => this.listOfMassHaul.Items.Add(x));
                 else this.listOfMassHaul.Items.Add("Ninguno");
             }
             else
@@ -121,7 +121,7 @@ namespace Rendarex.TelriTec.Reports.Core.View.Windows {
         #endregion
 
         #region Data Members
-        IEnumerable<EntityNameItem> Entities;
+        IEnumerable<EntityNameItem> Corridors;
         IEnumerable<EntityNameItem> Alignments;
         IEnumerable<EntityNameItem> SampleLinesGroups;
         Dictionary<ObjectId, string[]> MaterialList;
