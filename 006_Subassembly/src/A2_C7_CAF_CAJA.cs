@@ -30,8 +30,8 @@ namespace Subassembly
             string proxyDllFile = System.IO.Path.Combine(localPluginFolder, "735b1ab76b124b9399526e060eb70630_Proxy.dll");
 
             // check the template file whether it's newer than the already generated dll file
-            string commonAppDataSCDir = System.IO.Path.GetDirectoryName(System.Windows.Forms.Application.ExecutablePath);
-            string templateFile = System.IO.Path.Combine(commonAppDataSCDir, "ProxyDllTemplate.tpl");
+            string executableFolder = System.IO.Path.GetDirectoryName(System.Windows.Forms.Application.ExecutablePath);
+            string templateFile = System.IO.Path.Combine(executableFolder, "ProxyDllTemplate.tpl");
             bool needRegenerate = false;
             // When the proxy dll is missing it is always rebuilt, even if the template is absent;
             // ReadAllText then throws and the type initializer fails.
@@ -60,14 +60,12 @@ namespace Subassembly
                 sourceCodes = sourceCodes.Replace("%XamlFileName_Proxy%", "735b1ab76b124b9399526e060eb70630");
                 sourceCodes = sourceCodes.Replace("%Version_Proxy%", "13.2.707.0");
                 
-                var ReferencedAssemblyList = new List<string>
+                string[] assembliesReferenced =
                 {
                     "System.Windows.Forms.dll",
                     "Microsoft.CSharp.dll",
                     "System.dll",
                 };
-                
-                string[] assembliesReferenced = ReferencedAssemblyList.ToArray();
 
                 // The old dll is removed first, so a failed compile leaves no dll and the next
                 // start tries again.
@@ -104,8 +102,7 @@ namespace Subassembly
 
         private static void CompileCodes(string sourceCodes, string[] assembliesReferenced, string outputDLLPath)
         {
-            // The third argument asks CodeDOM to keep a copy of the assembly on disk at
-            // outputDLLPath so it can be loaded by path.
+            // The third argument asks the compiler to include debug information.
             System.CodeDom.Compiler.CompilerParameters compileParams = new System.CodeDom.Compiler.CompilerParameters(assembliesReferenced, outputDLLPath, true);
             compileParams.GenerateExecutable = false;
             
