@@ -59,11 +59,7 @@ namespace Subassembly
                 string code = codeTemplate.Replace("%SubassemblyClassName_Proxy%", "CARRIL_5_CAPAS");
                 code = code.Replace("%XamlFileName_Proxy%", "17519f4b75534390bd1cfb1731c2f458");
                 code = code.Replace("%Version_Proxy%", "13.3.766.0");
-                string winFormDLL = "System.Windows.Forms.dll";
-                string cSharpDLL = "Microsoft.CSharp.dll";
-                string systemDLL = "System.dll";
-                string[] referencedAssemblies;
-                referencedAssemblies = new string[] { winFormDLL, cSharpDLL, systemDLL };
+                string[] referencedAssemblies = new string[] { "System.Windows.Forms.dll", "Microsoft.CSharp.dll", "System.dll" };
                 // Remove the old library first so a failed build cannot leave the stale one to be
                 // loaded below.
                 if (File.Exists(proxyDllFile))
@@ -79,10 +75,10 @@ namespace Subassembly
         {
             try
             {
-                Assembly a = Assembly.LoadFrom(dllFile);
+                Assembly assembly = Assembly.LoadFrom(dllFile);
                 // The name must match the class the template declares after the placeholder
                 // substitution; passing true makes a mismatch throw rather than return null.
-                Type proxyClass = a.GetType("Autodesk.SubassemblyComposer.CivilRuntime.CARRIL_5_CAPAS", true);
+                Type proxyClass = assembly.GetType("Autodesk.SubassemblyComposer.CivilRuntime.CARRIL_5_CAPAS", true);
                 _DrawMethod = proxyClass.GetMethod("Draw");
                 _GetLogicalNamesMethod = proxyClass.GetMethod("GetLogicalNames");
                 _GetInputParametersMethod = proxyClass.GetMethod("GetInputParameters");
