@@ -28,8 +28,8 @@ namespace Subassembly
             string xamlGeneratedProxyDllPath = Path.Combine(executingDLLPath, "65af9fc08bfa4f1c90c7ad37be30bb58_Proxy.dll");
             // The template is read from the host executable's folder, while the DLL sits beside
             // this assembly, so the two paths can differ.
-            string templatPath = Path.GetDirectoryName(Application.ExecutablePath);
-            templatPath = Path.Combine(templatPath, "ProxyDllTemplate.tpl");
+            string templatePath = Path.GetDirectoryName(Application.ExecutablePath);
+            templatePath = Path.Combine(templatePath, "ProxyDllTemplate.tpl");
 
             bool needToCompile = false;
 
@@ -41,10 +41,10 @@ namespace Subassembly
             else
             {
                 //Is the generated proxy DLL old than the template? if yes, it need to rebuilt
-                if (File.Exists(templatPath))
+                if (File.Exists(templatePath))
                 {
                     DateTime dllLastModified = File.GetLastWriteTime(xamlGeneratedProxyDllPath);
-                    DateTime templateLastModified = File.GetLastWriteTime(templatPath);
+                    DateTime templateLastModified = File.GetLastWriteTime(templatePath);
                     // The DLL is rebuilt only when it is strictly older than the template. Equal
                     // timestamps keep the existing DLL.
                     if (dllLastModified < templateLastModified)
@@ -60,15 +60,12 @@ namespace Subassembly
 
             if (needToCompile)
             {
-                string codeTemplate = File.ReadAllText(templatPath);
+                string codeTemplate = File.ReadAllText(templatePath);
                 // Replace substitutes every occurrence of each placeholder in the template.
                 string codeToCompile = codeTemplate.Replace("%SubassemblyClassName_Proxy%", "RailDoubleTrackCANT_w_ExtraLayers");
                 codeToCompile = codeToCompile.Replace("%XamlFileName_Proxy%", "65af9fc08bfa4f1c90c7ad37be30bb58");
                 codeToCompile = codeToCompile.Replace("%Version_Proxy%", "12.0.842.0");
-                string refAssembly0 = "System.Windows.Forms.dll";
-                string refAssembly1 = "Microsoft.CSharp.dll";
-                string refAssembly2 = "System.dll";
-                string[] dllsReferenced = new string[] { refAssembly0, refAssembly1, refAssembly2,  };
+                string[] dllsReferenced = new string[] { "System.Windows.Forms.dll", "Microsoft.CSharp.dll", "System.dll" };
 
                 if (File.Exists(xamlGeneratedProxyDllPath))
                 {
