@@ -29,8 +29,8 @@ namespace Subassembly
             string proxyTemplateFilePath = Path.GetDirectoryName(Application.ExecutablePath);
             string proxyTemplateFilePathName = Path.Combine(proxyTemplateFilePath, "ProxyDllTemplate.tpl");
 
-            bool bDoIt = false;
-            if (!File.Exists(subassemblyProxyDllFile)) { bDoIt = true; }
+            bool needToCompile = false;
+            if (!File.Exists(subassemblyProxyDllFile)) { needToCompile = true; }
             else if (File.Exists(proxyTemplateFilePathName))
             {
                 DateTime dllTime = File.GetLastWriteTime(subassemblyProxyDllFile);
@@ -38,23 +38,20 @@ namespace Subassembly
 
                 // Rebuild only when the template was written after the proxy; equal timestamps
                 // keep the existing proxy.
-                if (dllTime < tplTime) { bDoIt = true; }
+                if (dllTime < tplTime) { needToCompile = true; }
             }
             else
             {
                 // With the proxy DLL but no template nothing can be rebuilt: the existing DLL is loaded as it is.
             }
 
-            if (bDoIt)
+            if (needToCompile)
             {
                 string srcTxt = File.ReadAllText(proxyTemplateFilePathName);
                 string code = srcTxt.Replace("%SubassemblyClassName_Proxy%", "Carril_MOP_01_SUBR");
                 code = code.Replace("%XamlFileName_Proxy%", "e2aa586489f941229e005ec1395f0f42");
                 code = code.Replace("%Version_Proxy%", "13.3.766.0");
-                string winDll = "System.Windows.Forms.dll";
-                string csharpDll = "Microsoft.CSharp.dll";
-                string systemDll = "System.dll";
-                string[] dlls = { winDll, csharpDll, systemDll };
+                string[] dlls = { "System.Windows.Forms.dll", "Microsoft.CSharp.dll", "System.dll" };
 
                 // Delete first so a failed compile cannot leave the stale proxy to be loaded.
                 if (File.Exists(subassemblyProxyDllFile))
@@ -91,8 +88,7 @@ namespace Subassembly
             string[] assembliesReferenced,
             string outputDLLPath)
         {
-            // The third argument keeps the compiled assembly out of memory, so it is written to
-            // outputDLLPath and loaded from disk afterwards.
+            // The third argument asks the compiler to include debug information.
             CompilerParameters paras = new CompilerParameters(assembliesReferenced, outputDLLPath, true);
             paras.GenerateExecutable = false;
             using (CSharpCodeProvider codeProvider = new CSharpCodeProvider())
