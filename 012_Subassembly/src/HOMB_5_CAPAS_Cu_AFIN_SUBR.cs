@@ -59,10 +59,7 @@ namespace Subassembly
                 proxyCodes = proxyCodes.Replace("%Version_Proxy%", "13.3.766.0");
 
                 //Prepare parameters to compile the proxy DLL
-                String frameworkDir = "System.Windows.Forms.dll";
-                String refCSharpDll = "Microsoft.CSharp.dll";
-                String systemDll = "System.dll";
-                String[] assembliesReferenced = new [] { frameworkDir, refCSharpDll, systemDll };
+                String[] assembliesReferenced = new [] { "System.Windows.Forms.dll", "Microsoft.CSharp.dll", "System.dll" };
                 // The old dll is removed first so a failed compile leaves no stale proxy; the next
                 // load then sees no file and retries generation.
                 if (File.Exists(proxyDLLFile))
@@ -83,10 +80,10 @@ namespace Subassembly
             // called.
             try
             {
-                Assembly subassemblyProxy = Assembly.LoadFrom(dllFile);
+                Assembly proxyAssembly = Assembly.LoadFrom(dllFile);
                 // The second argument makes a missing type throw rather than return null, which
                 // the catch then absorbs.
-                Type subassemblyType = subassemblyProxy.GetType("Autodesk.SubassemblyComposer.CivilRuntime.HOMB_5_CAPAS_Cu_AFIN_SUBR", true);
+                Type subassemblyType = proxyAssembly.GetType("Autodesk.SubassemblyComposer.CivilRuntime.HOMB_5_CAPAS_Cu_AFIN_SUBR", true);
                 _DrawMethod = subassemblyType.GetMethod("Draw");
                 _GetLogicalNamesMethod = subassemblyType.GetMethod("GetLogicalNames");
                 _GetInputParametersMethod = subassemblyType.GetMethod("GetInputParameters");
@@ -100,8 +97,7 @@ namespace Subassembly
 
         static private void CompileCodes(String sourceCodes, String[] assembliesReferenced, String outputDLLPath)
         {
-            // The third argument asks for the assembly to be kept in memory as well; the output
-            // path is still written to disk for later runs.
+            // The third argument asks the compiler to include debug information.
             System.CodeDom.Compiler.CompilerParameters compilParam = new System.CodeDom.Compiler.CompilerParameters(assembliesReferenced, outputDLLPath, true);
             compilParam.GenerateExecutable = false;
 
