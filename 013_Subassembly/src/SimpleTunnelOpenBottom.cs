@@ -33,19 +33,19 @@ namespace Subassembly
             string compileOutDir = Path.GetDirectoryName(Assembly.GetExecutingAssembly().Location);
             string outDLLPath = Path.Combine(compileOutDir, "036bcb4596304e9fbce62e7225479f69_Proxy.dll");
             string appDir = Path.GetDirectoryName(Application.ExecutablePath);
-            string templateDLLFile = Path.Combine(appDir, "ProxyDllTemplate.tpl");
+            string templateFile = Path.Combine(appDir, "ProxyDllTemplate.tpl");
             bool recompile = false;
             if ((!File.Exists(outDLLPath)))
             {
                 recompile = true;
             }
-            else if (File.Exists(templateDLLFile))
+            else if (File.Exists(templateFile))
             {
-                DateTime proxyCSFileWriteTime = File.GetLastWriteTime(outDLLPath);
-                DateTime tplFileWriteTime = File.GetLastWriteTime(templateDLLFile);
+                DateTime dllWriteTime = File.GetLastWriteTime(outDLLPath);
+                DateTime tplFileWriteTime = File.GetLastWriteTime(templateFile);
                 // Rebuild only when the library is strictly older than the template; equal write
                 // times keep the existing library.
-                if ((proxyCSFileWriteTime < tplFileWriteTime))
+                if ((dllWriteTime < tplFileWriteTime))
                 {
                     recompile = true;
                 }
@@ -56,19 +56,16 @@ namespace Subassembly
             }
             if (recompile)
             {
-                string templateSourceCodes = File.ReadAllText(templateDLLFile);
+                string templateSourceCodes = File.ReadAllText(templateFile);
                 // The placeholder tokens must match the template text exactly; an unmatched token
                 // stays in the source unchanged.
                 string sourceCodes = templateSourceCodes.Replace("%SubassemblyClassName_Proxy%", "SimpleTunnelOpenBottom");
                 sourceCodes = sourceCodes.Replace("%XamlFileName_Proxy%", "036bcb4596304e9fbce62e7225479f69");
                 sourceCodes = sourceCodes.Replace("%Version_Proxy%", "12.0.842.0");
-                string assm2Ref = "System.Windows.Forms.dll";
-                string assm3Ref = "Microsoft.CSharp.dll";
-                string assm4Ref = "System.dll";
                 string[] assembliesReferenced = new string[] {
-                        assm2Ref,
-                        assm3Ref,
-                        assm4Ref};
+                        "System.Windows.Forms.dll",
+                        "Microsoft.CSharp.dll",
+                        "System.dll"};
                 // The old library is deleted before compiling, so a failed compile leaves no
                 // outdated library behind to be loaded.
                 if (File.Exists(outDLLPath))
