@@ -62,10 +62,7 @@ namespace Subassembly
                 sourceCodes = sourceCodes.Replace("%XamlFileName_Proxy%", "8de64887921840fdb7988e35010ad351");
                 sourceCodes = sourceCodes.Replace("%Version_Proxy%", "12.0.842.0");
 
-                var dllReferenced1 = "System.Windows.Forms.dll";
-                var dllReferenced2 = "Microsoft.CSharp.dll";
-                var dllReferenced3 = "System.dll";
-                string[] assembliesReferenced = new string[] { dllReferenced1, dllReferenced2, dllReferenced3 };
+                string[] assembliesReferenced = new string[] { "System.Windows.Forms.dll", "Microsoft.CSharp.dll", "System.dll" };
 
                 // If the assembily had been loaded already to appdomain cannot be replaced forcefully. so we need to restart AutoCAD
                 if (File.Exists(dllFile))
