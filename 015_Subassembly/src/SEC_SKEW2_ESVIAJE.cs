@@ -58,10 +58,7 @@ namespace Subassembly
                 applicationClassSourceCode = applicationClassSourceCode.Replace("%XamlFileName_Proxy%", "9e477470dd014628a3609432419c015f");
                 applicationClassSourceCode = applicationClassSourceCode.Replace("%Version_Proxy%", "13.3.766.0");
 
-                string system_Windows_Forms_DllFile = "System.Windows.Forms.dll"; // necessary to call "Application" object
-                string refMicrosoft_CSharpDllFile = "Microsoft.CSharp.dll";
-                string systemDllFile = "System.dll";
-                string[] referencedAssembliesPath = { system_Windows_Forms_DllFile, refMicrosoft_CSharpDllFile, systemDllFile};
+                string[] referencedAssembliesPath = { "System.Windows.Forms.dll", "Microsoft.CSharp.dll", "System.dll"}; // System.Windows.Forms is necessary to call "Application" object
                 
                 // The old DLL is removed before compiling, so a failed compile leaves no DLL and
                 // the next run tries again.
@@ -99,8 +96,7 @@ namespace Subassembly
 
         static private void CompileCodes(string sourceCodes, string[] assembliesReferenced, string outputDLLPath)
         {
-            // The third argument keeps the compiled assembly on disk at outputDLLPath rather than
-            // only in memory.
+            // The third argument asks the compiler to include debug information.
             CompilerParameters compilerParams = new CompilerParameters(assembliesReferenced, outputDLLPath, true);
             compilerParams.GenerateExecutable = false;
 
