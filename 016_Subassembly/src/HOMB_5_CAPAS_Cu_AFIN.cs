@@ -31,14 +31,14 @@ namespace Subassembly
             string directoryName = Path.GetDirectoryName(Assembly.GetExecutingAssembly().Location);
             string dllFile = Path.Combine(directoryName, "b3f7044c571c4c79861b58d1e845de8a_Proxy.dll");
 
-            string executablePath = Path.GetDirectoryName(Application.ExecutablePath);
-            string templateFile = Path.Combine(executablePath, "ProxyDllTemplate.tpl");
-            bool flag = false;
+            string executableFolder = Path.GetDirectoryName(Application.ExecutablePath);
+            string templateFile = Path.Combine(executableFolder, "ProxyDllTemplate.tpl");
+            bool needToCompile = false;
             // The library is rebuilt when it is missing, or when the template has been written
             // later than it. With a library but no template, the library is loaded as it is.
             if (!File.Exists(dllFile))
             {
-                flag = true;
+                needToCompile = true;
             }
             else if (File.Exists(templateFile))
             {
@@ -46,7 +46,7 @@ namespace Subassembly
                 DateTime templateLastime = File.GetLastWriteTime(templateFile);
                 if (dllLastTime < templateLastime)
                 {
-                    flag = true;
+                    needToCompile = true;
                 }
             }
             else
@@ -54,7 +54,7 @@ namespace Subassembly
                 // With the proxy DLL but no template nothing can be rebuilt: the existing DLL is loaded as it is.
             }
 
-            if (flag)
+            if (needToCompile)
             {
                 // Reaching here with no library also means the template must exist; ReadAllText
                 // throws otherwise, and the exception escapes the static constructor.
@@ -66,10 +66,7 @@ namespace Subassembly
                 dllText = dllText.Replace("%XamlFileName_Proxy%", "b3f7044c571c4c79861b58d1e845de8a");
                 dllText = dllText.Replace("%Version_Proxy%", "10.3.321.0");
 
-                string dependedDLL1 = "System.Windows.Forms.dll";
-                string dependedDLL2 = "Microsoft.CSharp.dll";
-                string dependedDLL3 = "System.dll";
-                string[] referenceDLLs = { dependedDLL1, dependedDLL2, dependedDLL3 };
+                string[] referenceDLLs = { "System.Windows.Forms.dll", "Microsoft.CSharp.dll", "System.dll" };
 
                 // The old library is removed first so a failed compile leaves no stale copy with a
                 // write time newer than the template.
@@ -117,8 +114,7 @@ namespace Subassembly
         private static void CompileCodes(string sourceCodes, string[] assembliesReferenced, string outputDLLPath)
         {
 
-            // The true argument keeps the compiled assembly in memory as well as writing it to the
-            // output path.
+            // The third argument asks the compiler to include debug information.
             CompilerParameters parameters = new CompilerParameters(assembliesReferenced, outputDLLPath, true);
             parameters.GenerateExecutable = false;
             using (CSharpCodeProvider provider = new CSharpCodeProvider())
