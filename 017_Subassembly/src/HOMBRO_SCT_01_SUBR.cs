@@ -27,8 +27,8 @@ namespace Subassembly
             _GetOutputParametersMethod = null;
             string thisAssemblyDirectory = Path.GetDirectoryName(Assembly.GetExecutingAssembly().Location);
             string dllPathName = Path.Combine(thisAssemblyDirectory, "6e1f900d062e443d85dd86f4f7df60e3_Proxy.dll");
-            string fullExePathName = Path.GetDirectoryName(Application.ExecutablePath);
-            string templateFileName = Path.Combine(fullExePathName, "ProxyDllTemplate.tpl");
+            string exeDirectory = Path.GetDirectoryName(Application.ExecutablePath);
+            string templateFileName = Path.Combine(exeDirectory, "ProxyDllTemplate.tpl");
             bool proceedToCompile = false;
             if (!File.Exists(dllPathName))
                 proceedToCompile = true;
@@ -56,10 +56,7 @@ namespace Subassembly
                 sourceCodes = sourceCodes.Replace("%SubassemblyClassName_Proxy%", "HOMBRO_SCT_01_SUBR");
                 sourceCodes = sourceCodes.Replace("%XamlFileName_Proxy%", "6e1f900d062e443d85dd86f4f7df60e3");
                 sourceCodes = sourceCodes.Replace("%Version_Proxy%", "13.3.766.0");
-                string assemblyOne = "System.Windows.Forms.dll";
-                string assemblyTwo = "Microsoft.CSharp.dll";
-                string assemblyThree = "System.dll";
-                string[] assembliesReferenced = new string[] { assemblyOne, assemblyTwo, assemblyThree };
+                string[] assembliesReferenced = new string[] { "System.Windows.Forms.dll", "Microsoft.CSharp.dll", "System.dll" };
                 // Deleted before compiling so the compiler writes a fresh file; a locked, already
                 // loaded copy makes this throw.
                 if (File.Exists(dllPathName))
@@ -90,8 +87,7 @@ namespace Subassembly
         }
         private static void CompileCodes(string sourceCodes, string[] assembliesReferenced, string outputDLLPath)
         {
-            // The true argument keeps the assembly only in memory for the compiler results, but it
-            // is still written to the output path.
+            // The third argument asks the compiler to include debug information.
             CompilerParameters createDllParameters = new CompilerParameters(assembliesReferenced, outputDLLPath, true);
             createDllParameters.GenerateExecutable = false;
             using (CSharpCodeProvider csProvider = new CSharpCodeProvider())
