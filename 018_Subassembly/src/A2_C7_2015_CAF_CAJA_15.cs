@@ -51,14 +51,10 @@ namespace Subassembly {
                 proxySourceCodes = proxySourceCodes.Replace("%XamlFileName_Proxy%", "8ae5891ef93b424ba3bd9c46902ef53c");
                 proxySourceCodes = proxySourceCodes.Replace("%Version_Proxy%", "10.4.497.0");
 
-                string winformsAssemblyLocation = "System.Windows.Forms.dll";
-                string csharpAssemblyLocation = "Microsoft.CSharp.dll";
-                string systemAssemblyLocation = "System.dll";
-
                 string[] assembliesReferenced = new string[] {
-                    winformsAssemblyLocation,
-                    csharpAssemblyLocation,
-                    systemAssemblyLocation 
+                    "System.Windows.Forms.dll",
+                    "Microsoft.CSharp.dll",
+                    "System.dll" 
                 };
 
                 // Delete first so a failed compile cannot leave the old DLL behind looking
