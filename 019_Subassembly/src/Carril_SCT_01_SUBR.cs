@@ -58,10 +58,10 @@ namespace Subassembly
            string currentLocation = Path.GetDirectoryName(Assembly.GetExecutingAssembly().Location);
            string proxyDLLFile = Path.Combine(currentLocation, "577380817bbd4be5947120973e7c858c_Proxy.dll");
 
-           string codeBase = Path.GetDirectoryName(Application.ExecutablePath);
+           string exeFolder = Path.GetDirectoryName(Application.ExecutablePath);
            // The template comes from the host executable's folder, whereas the DLL is written
            // beside this assembly, so the two folders can differ.
-           string templateFile = Path.Combine(codeBase, "ProxyDllTemplate.tpl");
+           string templateFile = Path.Combine(exeFolder, "ProxyDllTemplate.tpl");
 
            bool shouldCompile = false;
 
@@ -73,12 +73,12 @@ namespace Subassembly
            }
            else if (File.Exists(templateFile))
            {
-              DateTime dt1 = File.GetLastWriteTime(proxyDLLFile);
-              DateTime dt2 = File.GetLastWriteTime(templateFile);
+              DateTime dllLastModified = File.GetLastWriteTime(proxyDLLFile);
+              DateTime templateLastModified = File.GetLastWriteTime(templateFile);
 
               // Rebuild only when the template was written after the DLL; equal timestamps keep
               // the existing DLL.
-              if (dt1 < dt2)
+              if (dllLastModified < templateLastModified)
               {
                   // DLL has been obsolete
                   shouldCompile = true;
@@ -126,8 +126,8 @@ namespace Subassembly
               // throwOnError makes a mismatch throw.
               Type type = assem.GetType("Autodesk.SubassemblyComposer.CivilRuntime.Carril_SCT_01_SUBR", true);
 
-              // GetMethod returns null when the name is absent or when overloads make the match
-              // ambiguous.
+              // GetMethod returns null when the name is absent and throws when overloads make the
+              // match ambiguous.
               _DrawMethod = type.GetMethod("Draw");
 
 
