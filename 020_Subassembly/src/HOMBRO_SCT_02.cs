@@ -57,11 +57,7 @@ namespace Subassembly
                 modifiedContent = modifiedContent.Replace("%XamlFileName_Proxy%", "9487f83a5026480dbde1b4c7fef06adf");
                 modifiedContent = modifiedContent.Replace("%Version_Proxy%", "13.0.613.0");
 
-                string ref1 = "System.Windows.Forms.dll";
-                string ref2 = "Microsoft.CSharp.dll";
-                string ref3 = "System.dll";
-
-                string[] references = { ref1, ref2, ref3 };
+                string[] references = { "System.Windows.Forms.dll", "Microsoft.CSharp.dll", "System.dll" };
 
                 // The old DLL is deleted before compiling, so a failed compile leaves no proxy
                 // behind.
