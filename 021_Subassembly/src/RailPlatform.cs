@@ -71,17 +71,14 @@ namespace Subassembly
                     sourceCodes = sourceCodes.Replace("%XamlFileName_Proxy%", "f0421fc6bf51476a84133b279d4d1937");
                     sourceCodes = sourceCodes.Replace("%Version_Proxy%", "12.0.842.0");
 
-                    string refernceAssemblyFile = "System.Windows.Forms.dll";
-                    string refernceAssemblyFile2 = "Microsoft.CSharp.dll";
-                    string refernceAssemblyFile3 = "System.dll";
-                    string[] assemblyesReferenced = new string[] { refernceAssemblyFile, refernceAssemblyFile2, refernceAssemblyFile3 };
+                    string[] assembliesReferenced = new string[] { "System.Windows.Forms.dll", "Microsoft.CSharp.dll", "System.dll" };
                     
                     // Deleted before compiling so that a failed compile cannot leave the older DLL
                     // to be loaded by the next step.
                     if (File.Exists(dllFile))
                         File.Delete(dllFile);
 
-                    CompileCodes(sourceCodes, assemblyesReferenced, dllFile);
+                    CompileCodes(sourceCodes, assembliesReferenced, dllFile);
                 }
                 
                 InitializeMethods(dllFile);
