@@ -647,20 +647,20 @@ Public Class Form1
         '   PST(tbPSTX, tbPSTY)
         '   PI (tbPIX, tbPIY)
 
-        Dim ret1 As Double
-        Dim ret2 As Double
+        Dim DifX As Double
+        Dim DifY As Double
         Dim R As Double
         Dim T As Double
         Dim x As Double
         Dim y As Double
 
-        ret1 = Val(tbPIX.Text) - Val(tbPSTX.Text)
-        ret2 = Val(tbPIY.Text) - Val(tbPSTY.Text)
+        DifX = Val(tbPIX.Text) - Val(tbPSTX.Text)
+        DifY = Val(tbPIY.Text) - Val(tbPSTY.Text)
 
         ' Coincident PST and PI (within 0.001) give no direction, so the table stays in local
         ' orientation.
-        If Math.Abs(ret1) > 0.001 Or Math.Abs(ret2) > 0.001 Then
-            Dim Grot As Double = Math.Atan2(ret2, ret1)
+        If Math.Abs(DifX) > 0.001 Or Math.Abs(DifY) > 0.001 Then
+            Dim AnguloGiro As Double = Math.Atan2(DifY, DifX)
 
             Dim pix, piy As Double
             pix = Val(tbPIX.Text)
@@ -669,7 +669,7 @@ Public Class Form1
                 x = Tabla(i, 5)
                 y = Tabla(i, 6)
                 PolDeCar(x - pix, y - piy, R, T)
-                T = T + Grot
+                T = T + AnguloGiro
                 CarDePol(R, T, x, y)
                 Tabla(i, 5) = pix + x
                 Tabla(i, 6) = piy + y
@@ -787,36 +787,36 @@ Public Class Form1
         parte2.WriteLine(30)
         parte2.WriteLine("0.0")         ' Z
         '       Inicio del arco (PC)
-        Dim RR1x, RR1y As Double
-        Dim RRO1 As Double
-        Dim Aux As Double
-        RR1x = Tabla(1, 5) - Tabla(NumPun + 1, 5)    ' radio en X 
-        RR1y = Tabla(1, 6) - Tabla(NumPun + 1, 6)    ' radio en Y
-        PolDeCar(RR1x, RR1y, RRO1, Aux)
+        Dim RadioX, RadioY As Double
+        Dim RadioArco As Double
+        Dim AnguloPC As Double
+        RadioX = Tabla(1, 5) - Tabla(NumPun + 1, 5)    ' radio en X 
+        RadioY = Tabla(1, 6) - Tabla(NumPun + 1, 6)    ' radio en Y
+        PolDeCar(RadioX, RadioY, RadioArco, AnguloPC)
         '       Fin del arco (PT)
-        RR1x = Tabla(NumPun, 5) - Tabla(NumPun + 1, 5)    ' radio en X 
-        RR1y = Tabla(NumPun, 6) - Tabla(NumPun + 1, 6)    ' radio en Y
-        Dim RR2o As Double
-        PolDeCar(RR1x, RR1y, RRO1, RR2o)
-        ' Both PolDeCar calls measure from the center row, so RRO1 ends up as the distance from
-        ' the center to PT. Aux keeps the PC angle, in radians.
+        RadioX = Tabla(NumPun, 5) - Tabla(NumPun + 1, 5)    ' radio en X 
+        RadioY = Tabla(NumPun, 6) - Tabla(NumPun + 1, 6)    ' radio en Y
+        Dim AnguloPT As Double
+        PolDeCar(RadioX, RadioY, RadioArco, AnguloPT)
+        ' Both PolDeCar calls measure from the center row, so RadioArco ends up as the distance from
+        ' the center to PT. AnguloPC keeps the PC angle, in radians.
         parte2.WriteLine(40)
-        parte2.WriteLine(RRO1)          'Radio
+        parte2.WriteLine(RadioArco)          'Radio
 
         parte2.WriteLine(50)
         ' DXF arcs run counterclockwise from angle 50 to angle 51. A right curve has its center on
         ' the -Y side, so PC to PT is clockwise. The arc must then start at the PT angle and end
         ' at the PC angle. A left curve starts at PC.
         If coDerIzq.Text = "Der." Then
-            parte2.WriteLine(GraDeRad(RR2o))
+            parte2.WriteLine(GraDeRad(AnguloPT))
         Else
-            parte2.WriteLine(GraDeRad(Aux))
+            parte2.WriteLine(GraDeRad(AnguloPC))
         End If
         parte2.WriteLine(51)
         If coDerIzq.Text = "Der." Then
-            parte2.WriteLine(GraDeRad(Aux))
+            parte2.WriteLine(GraDeRad(AnguloPC))
         Else
-            parte2.WriteLine(GraDeRad(RR2o))
+            parte2.WriteLine(GraDeRad(AnguloPT))
         End If
 
         '   TEXT (textos PC y PT)
@@ -976,10 +976,10 @@ Public Class Form1
     ''' </summary>
     Private Function CadDeDist(ByVal Distancia As Double, ByVal EstPrinACada As Integer) As String
         Dim Est As Integer = Math.Floor(Distancia / EstPrinACada)
-        Dim Dir As Double = Distancia - Est * EstPrinACada
+        Dim Resto As Double = Distancia - Est * EstPrinACada
 
         Dim Retorno As String
-        Retorno = Str(Est) + " + " + Dir.ToString("f3")
+        Retorno = Str(Est) + " + " + Resto.ToString("f3")
         Return Retorno
     End Function
 
