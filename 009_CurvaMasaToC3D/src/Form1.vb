@@ -14,27 +14,27 @@ Imports Autodesk.AutoCAD.EditorInput
 Public Class Form1
 
     ''' <summary>
-    ''' The readers open these paths, not the text boxes. Only the FileOk handlers set fileName1 to
-    ''' fileName4, fileName7 and fileName9, so a path typed by hand passes the empty-box check but
-    ''' is never read.
+    ''' The readers open these paths, not the text boxes. Only the FileOk handlers set vf1File,
+    ''' vf2File, pu1File, ve1File, vfTextFile and c3dReportFile, so a path typed by hand passes the
+    ''' empty-box check but is never read.
     ''' </summary>
-    Public fileName1 As String = "C:\"
-    Public fileName2 As String = "C:\"
-    Public fileName3 As String = "C:\"
-    Public fileName4 As String = "C:\"
-    Public fileName5 As String = "C:\"
-    Public fileName6 As String = "C:\"
-    Public fileName7 As String = "C:\"
-    Public fileName8 As String = "C:\"
-    Public fileName9 As String = "C:\"
-    Public fileName10 As String = "C:\"
+    Public vf1File As String = "C:\"
+    Public vf2File As String = "C:\"
+    Public pu1File As String = "C:\"
+    Public ve1File As String = "C:\"
+    Public vfOutputFile As String = "C:\"
+    Public ve1OutputFile As String = "C:\"
+    Public vfTextFile As String = "C:\"
+    Public vfTextOutputFile As String = "C:\"
+    Public c3dReportFile As String = "C:\"
+    Public vfReportOutputFile As String = "C:\"
 
     ''' <summary>
-    ''' value11 and value21 carry the current VF1 station and VF2 base elevation down to ReadPU1,
-    ''' which writes them into every row it emits.
+    ''' vf1Station and vf2BaseElevation carry the current VF1 station and VF2 base elevation down
+    ''' to ReadPU1, which writes them into every row it emits.
     ''' </summary>
-    Public value11 As Double
-    Public value21 As Single
+    Public vf1Station As Double
+    Public vf2BaseElevation As Single
 
     Public pag3 As Integer = 1
 
@@ -99,8 +99,8 @@ Public Class Form1
             ' Example: road "A", section "01" and folder "D:\out" give "D:\out\CMA01_VF.txt".
             ' Button8 builds the same name, so both tabs overwrite each other's file for the same
             ' road and section.
-            fileName5 = TextBox5.Text & "\" & "CM" & txtProyecto.Text & txtTramo.Text & "_VF" & ".txt"
-            Label2.Text = "Contenido: " & fileName5
+            vfOutputFile = TextBox5.Text & "\" & "CM" & txtProyecto.Text & txtTramo.Text & "_VF" & ".txt"
+            Label2.Text = "Contenido: " & vfOutputFile
 
             ReadVF1()
 
@@ -128,17 +128,15 @@ Public Class Form1
         ProgressBar2.Value = 1
         ProgressBar2.Show()
 
-        Dim fileName5Aux As String
-        fileName5Aux = fileName5
         ' The file is written only when a PU1 chain is reached, so a stale file from an earlier
         ' run is removed first rather than left in place.
-        If File.Exists(fileName5Aux) Then
-            File.Delete(fileName5Aux)
+        If File.Exists(vfOutputFile) Then
+            File.Delete(vfOutputFile)
         End If
 
         ' File.Open with only a FileMode opens for read/write and shares nothing, so a read-only
         ' file or one open in another program throws.
-        Using reader As New System.IO.BinaryReader(System.IO.File.Open(fileName1, IO.FileMode.Open))
+        Using reader As New System.IO.BinaryReader(System.IO.File.Open(vf1File, IO.FileMode.Open))
             Dim pos As Integer = 0
             Dim contador As Integer = 1
             ' Records are 11 bytes: Double station (8), Int16 VF2 pointer (2), Boolean (1). A
@@ -146,7 +144,7 @@ Public Class Form1
             ' record.
             Dim length As Integer = CType(reader.BaseStream.Length, Integer)
             While (pos < length)
-                value11 = reader.ReadDouble()
+                vf1Station = reader.ReadDouble()
                 Dim Apuntador1 = reader.ReadInt16()
                 Dim final = reader.ReadBoolean()
                 ' VF2 is reopened and scanned in full for every VF1 record, so the work grows as
@@ -168,14 +166,14 @@ Public Class Form1
     ''' </summary>
     Public Sub ReadVF2(ByVal apuntador1 As Integer)
 
-        Using reader As New System.IO.BinaryReader(System.IO.File.Open(fileName2, IO.FileMode.Open))
+        Using reader As New System.IO.BinaryReader(System.IO.File.Open(vf2File, IO.FileMode.Open))
 
             Dim pos As Integer = 0
             Dim contador As Integer = 1
             Dim length As Integer = CType(reader.BaseStream.Length, Integer)
 
             While (pos < length)
-                value21 = reader.ReadSingle()
+                vf2BaseElevation = reader.ReadSingle()
                 Dim value22 = reader.ReadSingle()
                 Dim value23 = reader.ReadSingle()
                 Dim value24 = reader.ReadSingle()
@@ -213,30 +211,30 @@ Public Class Form1
         ' then stays full.
         ProgressBar2.PerformStep()
 
-        Using reader As New System.IO.BinaryReader(System.IO.File.Open(fileName3, IO.FileMode.Open))
+        Using reader As New System.IO.BinaryReader(System.IO.File.Open(pu1File, IO.FileMode.Open))
 
             Dim pos As Integer = 0
             Dim contador As Integer = 1
 
-            Dim Value As Single = 0
+            Dim elevation As Single = 0
             Dim Linea1 As Boolean = True
             Dim length As Integer = CType(reader.BaseStream.Length, Integer)
             While (pos < length)
-                Dim Value1 = reader.ReadSingle()
-                Dim Value2 = reader.ReadSingle()
-                Dim Value3 = reader.ReadSingle()
+                Dim distance = reader.ReadSingle()
+                Dim offset = reader.ReadSingle()
+                Dim nextRecord = reader.ReadSingle()
 
                 If contador = apuntador2 Then
 
                     ' Point elevation is the VF2 base plus the PU1 offset. Example: base 100.50
                     ' and offset -2.00 give 98.50.
-                    Value = value21 + Value2
+                    elevation = vf2BaseElevation + offset
 
                     ' The first point of each chain is preceded by a centreline row at distance 0
                     ' with the base elevation.
                     If Linea1 = True Then
                         rows10 = Me.table10.NewRow()
-                        rows10("Estacion-Distancia-Elevacion") = value11.ToString + "," + "0" + "," + CStr(value21)
+                        rows10("Estacion-Distancia-Elevacion") = vf1Station.ToString + "," + "0" + "," + CStr(vf2BaseElevation)
                         Me.table10.Rows.Add(rows10)
                         Linea1 = False
                     End If
@@ -244,11 +242,11 @@ Public Class Form1
                     rows10 = Me.table10.NewRow()
                     ' ToString follows the current culture. Under a comma decimal separator the
                     ' numbers would contain commas inside this comma-separated line.
-                    rows10("Estacion-Distancia-Elevacion") = value11.ToString + "," + Value1.ToString + "," + Value.ToString
+                    rows10("Estacion-Distancia-Elevacion") = vf1Station.ToString + "," + distance.ToString + "," + elevation.ToString
                     Me.table10.Rows.Add(rows10)
 
-                    ' Value3 is the 1-based number of the next PU1 record in the chain.
-                    apuntador2 = CInt(Value3)
+                    ' nextRecord is the 1-based number of the next PU1 record in the chain.
+                    apuntador2 = CInt(nextRecord)
 
                 End If
 
@@ -273,10 +271,8 @@ Public Class Form1
         ' copying. Without header text each row becomes one line.
         DataGridView10.SelectAll()
 
-        Dim dirC3D As String = fileName5
-
         ' TrimEnd drops the trailing line break after the last row.
-        System.IO.File.WriteAllText(dirC3D, _
+        System.IO.File.WriteAllText(vfOutputFile, _
                                     DataGridView10.GetClipboardContent.GetText.TrimEnd())
 
         DataGridView10.ClearSelection()
@@ -301,15 +297,13 @@ Public Class Form1
         Dim arr(2) As String
         Dim itm As ListViewItem
 
-        Dim fileName6Aux As String
-        fileName6Aux = fileName6
         ' The writer below opens in append mode, so the old file must be deleted or this run would
         ' be added after the previous one.
-        If File.Exists(fileName6Aux) Then
-            File.Delete(fileName6Aux)
+        If File.Exists(ve1OutputFile) Then
+            File.Delete(ve1OutputFile)
         End If
 
-        Dim reader1 As New System.IO.BinaryReader(System.IO.File.Open(fileName4, IO.FileMode.Open))
+        Dim reader1 As New System.IO.BinaryReader(System.IO.File.Open(ve1File, IO.FileMode.Open))
 
         Using reader1
 
@@ -317,38 +311,38 @@ Public Class Form1
             Dim length As Integer = CType(reader1.BaseStream.Length, Integer)
             Dim contador As Integer = 1
             ' Number of records. Example: 80 bytes give 5.
-            Dim Llimite As Integer = CType(length / 16, Double)
-            Dim sfinal As String = " "
+            Dim recordCount As Integer = CType(length / 16, Double)
+            Dim curveLengthText As String = " "
 
             While (pos < length)
 
-                Dim value12 = reader1.ReadDouble()
-                Dim value13 = reader1.ReadSingle()
-                Dim value14 = reader1.ReadSingle()
+                Dim ve1Station = reader1.ReadDouble()
+                Dim pivElevation = reader1.ReadSingle()
+                Dim curveLength = reader1.ReadSingle()
 
                 ' Open the file to write to it.
 
-                Dim writer1 As IO.StreamWriter = My.Computer.FileSystem.OpenTextFileWriter(fileName6, True)
+                Dim writer1 As IO.StreamWriter = My.Computer.FileSystem.OpenTextFileWriter(ve1OutputFile, True)
 
                 ' The file is reopened in append mode and closed for every record.
-                writer1.Write((value12) & " ")
-                writer1.Write((value13) & " ")
+                writer1.Write((ve1Station) & " ")
+                writer1.Write((pivElevation) & " ")
 
                 ' The first and last PIV get a blank curve length. Example: with 5 records,
                 ' records 1 and 5 print " " instead of their third value.
-                If contador = 1 Or contador = Llimite Then
-                    sfinal = " "
-                    writer1.WriteLine(sfinal)
+                If contador = 1 Or contador = recordCount Then
+                    curveLengthText = " "
+                    writer1.WriteLine(curveLengthText)
                 Else
-                    sfinal = value14.ToString
-                    writer1.WriteLine(value14)
+                    curveLengthText = curveLength.ToString
+                    writer1.WriteLine(curveLength)
                 End If
 
                 writer1.Close()
 
-                arr(0) = value12.ToString
-                arr(1) = value13.ToString
-                arr(2) = sfinal
+                arr(0) = ve1Station.ToString
+                arr(1) = pivElevation.ToString
+                arr(2) = curveLengthText
 
                 itm = New ListViewItem(arr)
 
@@ -413,7 +407,7 @@ Public Class Form1
         If (myStream IsNot Nothing) Then
             myStream.Close()
         End If
-        fileName1 = TextBox1.Text
+        vf1File = TextBox1.Text
 
     End Sub
 
@@ -427,7 +421,7 @@ Public Class Form1
         If (myStream IsNot Nothing) Then
             myStream.Close()
         End If
-        fileName2 = TextBox2.Text
+        vf2File = TextBox2.Text
 
     End Sub
 
@@ -440,7 +434,7 @@ Public Class Form1
         If (myStream IsNot Nothing) Then
             myStream.Close()
         End If
-        fileName3 = TextBox3.Text
+        pu1File = TextBox3.Text
 
     End Sub
 
@@ -453,7 +447,7 @@ Public Class Form1
         If (myStream IsNot Nothing) Then
             myStream.Close()
         End If
-        fileName4 = TextBox4.Text
+        ve1File = TextBox4.Text
 
     End Sub
 
@@ -476,15 +470,15 @@ Public Class Form1
             MessageBox.Show("No ha seleccionado Carretera o Tramo")
         Else
             ' Example: road "A", section "01" give "CMA01_VE1.txt" in the chosen folder.
-            fileName6 = TextBox5.Text & "\" & "CM" & txtProyecto.Text & txtTramo.Text & "_VE1" & ".txt"
-            Label5.Text = "Contenido: " & fileName6
+            ve1OutputFile = TextBox5.Text & "\" & "CM" & txtProyecto.Text & txtTramo.Text & "_VE1" & ".txt"
+            Label5.Text = "Contenido: " & ve1OutputFile
             ReadVE1()
         End If
 
     End Sub
 
     ''' <summary>
-    ''' Only the boxes and labels are cleared. fileName1 to fileName4 keep the old paths until new
+    ''' Only the boxes and labels are cleared. vf1File, vf2File, pu1File and ve1File keep the old paths until new
     ''' files are picked.
     ''' </summary>
     Private Sub Button7_Click(ByVal sender As Object, ByVal e As EventArgs) Handles Button7.Click
@@ -515,18 +509,15 @@ Public Class Form1
             MessageBox.Show("No ha seleccionado Carretera o Tramo")
         Else
 
-            fileName8 = TextBox7.Text & "\" & "CM" & txtProyecto2.Text & txtTramo2.Text & "_VF" & ".txt"
-            Label6.Text = "Contenido: " & fileName8
+            vfTextOutputFile = TextBox7.Text & "\" & "CM" & txtProyecto2.Text & txtTramo2.Text & "_VF" & ".txt"
+            Label6.Text = "Contenido: " & vfTextOutputFile
 
-            Dim projectFilename As String = fileName7
-            Using sReader As New StreamReader(projectFilename)
+            Using sReader As New StreamReader(vfTextFile)
 
-            Label1.Text = fileName7.ToString()
+            Label1.Text = vfTextFile.ToString()
 
-            Dim fileName8Aux As String
-            fileName8Aux = fileName8.ToString()
-            If File.Exists(fileName8Aux) Then
-                File.Delete(fileName8Aux)
+            If File.Exists(vfTextOutputFile) Then
+                File.Delete(vfTextOutputFile)
             End If
 
             Dim line As String
@@ -653,9 +644,7 @@ Public Class Form1
 
             DataGridView3.SelectAll()
 
-            Dim dirC3D As String = fileName8
-
-            System.IO.File.WriteAllText(dirC3D, DataGridView3.GetClipboardContent.GetText.TrimEnd())
+            System.IO.File.WriteAllText(vfTextOutputFile, DataGridView3.GetClipboardContent.GetText.TrimEnd())
 
             DataGridView3.ClearSelection()
 
@@ -681,7 +670,7 @@ Public Class Form1
         If (myStream IsNot Nothing) Then
             myStream.Close()
         End If
-        fileName7 = TextBox6.Text
+        vfTextFile = TextBox6.Text
 
     End Sub
 
@@ -755,7 +744,7 @@ Public Class Form1
         If (myStream IsNot Nothing) Then
             myStream.Close()
         End If
-        fileName9 = TextBox8.Text
+        c3dReportFile = TextBox8.Text
 
     End Sub
 
@@ -784,19 +773,18 @@ Public Class Form1
             MessageBox.Show("No ha seleccionado Carretera o Tramo")
         Else
             ' Example: road "A", section "01" give "CMA01.vf" in the chosen folder.
-            fileName10 = TextBox9.Text & "\" & "CM" & TextBox10.Text & TextBox11.Text & ".vf"
+            vfReportOutputFile = TextBox9.Text & "\" & "CM" & TextBox10.Text & TextBox11.Text & ".vf"
 
-            Dim projectFilename As String = fileName9
-            Using reader As New StreamReader(projectFilename)
+            Using reader As New StreamReader(c3dReportFile)
 
             Dim words As String() = New String(3) {}
             Dim words2 As String() = New String(2) {}
-            Dim contador6 As Integer = 0
-            Dim words6 As String = ""
+            Dim lineNumber As Integer = 0
+            Dim token As String = ""
             Dim line As String
             Dim ListC3D As Boolean = True
 
-            Label10.Text = "Contenido Replanteo: " & fileName10
+            Label10.Text = "Contenido Replanteo: " & vfReportOutputFile
 
             If crear1 Then
 
@@ -812,7 +800,7 @@ Public Class Form1
 
             While Not reader.EndOfStream
                 line = reader.ReadLine()
-                contador6 = contador6 + 1
+                lineNumber = lineNumber + 1
                 ListC3D = True
                 Dim words5 As String() = line.Split(New Char() {" "c, vbTab})
                 ' Blank lines, lines starting with a separator and lines starting with "Fuera" are
@@ -825,7 +813,7 @@ Public Class Form1
                 For Each word As String In words5
                     If ListC3D Then
                         ' The first 14 lines of the report are never parsed.
-                        If contador6 > 14 Then
+                        If lineNumber > 14 Then
                         ' Here i counts every split element, empty ones included, so fields must
                         ' be separated by exactly one space or tab. A shorter line leaves earlier
                         ' values in words.
@@ -833,18 +821,18 @@ Public Class Form1
                                 Case 0
                                     findelinea = True
                                 Case 1
-                                    words6 = word.ToString()
+                                    token = word.ToString()
                                     ' Example: "1+020.00" becomes "1020.00", which can then be
                                     ' stored as a number in indice.
-                                    words(1) = words6.Replace("+", "")
+                                    words(1) = token.Replace("+", "")
                                 Case 2
-                                    words6 = word.ToString()
-                                    words(2) = words6.Replace("m", "")
+                                    token = word.ToString()
+                                    words(2) = token.Replace("m", "")
                                 Case 3
-                                    words6 = word.ToString()
-                                    Dim words10 As String = words6.Replace("""", "")
+                                    token = word.ToString()
+                                    Dim unquoted As String = token.Replace("""", "")
                                     ' Example: "100.25m" becomes "100.25".
-                                    words(3) = words10.Replace("m", "")
+                                    words(3) = unquoted.Replace("m", "")
                             End Select
                         End If
                     End If
@@ -877,17 +865,17 @@ Public Class Form1
             dv1.Sort = "indice ASC, zero DESC"
             DataGridView1.DataSource = dv1
 
-            Dim I2 As Integer = 0
-            Dim lejex As String = ""
+            Dim rowIndex As Integer = 0
+            Dim lastCentreElevation As String = ""
 
             ' This runs in file order, not the sorted view. Each row takes the elevation of the
             ' last centreline point above it, so rows before the first centreline row keep "".
             For Each line2 As DataRow In table.Rows
-                If CSng(table.Rows(I2).Item("distancia")) = 0 Then
-                    lejex = table.Rows(I2).Item("elevacion")
+                If CSng(table.Rows(rowIndex).Item("distancia")) = 0 Then
+                    lastCentreElevation = table.Rows(rowIndex).Item("elevacion")
                 End If
-                table.Rows(I2).Item("ejezero") = lejex
-                I2 = I2 + 1
+                table.Rows(rowIndex).Item("ejezero") = lastCentreElevation
+                rowIndex = rowIndex + 1
             Next line2
 
             Dim dv2 As New DataView(table)
@@ -920,16 +908,16 @@ Public Class Form1
                 crear4 = False
             End If
 
-            Dim pit1 As Double = CDbl(String.Format("{0:00.000}", 0))
+            Dim station As Double = CDbl(String.Format("{0:00.000}", 0))
             Dim pit2 As Double = CDbl(String.Format("{0:00.000}", 0))
             ' Record numbers restart at 81 for every station. Extra records for the same station
             ' continue 82, 83 and so on.
-            Dim rwid As Integer = 81
+            Dim recordNumber As Integer = 81
             Dim edad As Integer = 0
 
-            Dim ptr As Single = 0
-            Dim edar As Integer = 0
-            Dim node As Boolean = True
+            Dim centreElevation As Single = 0
+            Dim pointIndex As Integer = 0
+            Dim firstStation As Boolean = True
             For Each row As DataGridViewRow In DataGridView1.Rows
 
                 ' Centreline points are not written. They only supply the reference elevation.
@@ -937,39 +925,39 @@ Public Class Form1
                 Else
                     ' A new station flushes the record being built. Only the first station skips
                     ' the flush, since nothing is pending yet.
-                    If pit1 <> row.Cells(1).Value Then
-                        If node Then node = False Else table2.Rows.Add(rows2) : table4.Rows.Add(rows4) : rwid = 81
+                    If station <> row.Cells(1).Value Then
+                        If firstStation Then firstStation = False Else table2.Rows.Add(rows2) : table4.Rows.Add(rows4) : recordNumber = 81
                         rows2 = Me.table2.NewRow()
                         rows4 = Me.table4.NewRow()
-                        edar = 0
+                        pointIndex = 0
                         edad = 1
-                        pit1 = row.Cells(1).Value
+                        station = row.Cells(1).Value
                         ' Cells(5) is ejezero. An empty value here, from a point before any
                         ' centreline row, fails conversion to Single.
-                        ptr = row.Cells(5).Value
+                        centreElevation = row.Cells(5).Value
                     End If
                     ' A sixth point on one station closes the record and opens a continuation.
                     ' Example: seven side points give A81 with five points and A82 with two.
-                    If edar > 4 Then : table2.Rows.Add(rows2) : table4.Rows.Add(rows4)
-                        rows2 = Me.table2.NewRow() : rows4 = Me.table4.NewRow() : rwid = rwid + 1
-                        rows2("Trabajo") = TextBox10.Text & rwid.ToString : rows2("Estacion") = pit1
-                        rows2("EEje") = ptr
+                    If pointIndex > 4 Then : table2.Rows.Add(rows2) : table4.Rows.Add(rows4)
+                        rows2 = Me.table2.NewRow() : rows4 = Me.table4.NewRow() : recordNumber = recordNumber + 1
+                        rows2("Trabajo") = TextBox10.Text & recordNumber.ToString : rows2("Estacion") = station
+                        rows2("EEje") = centreElevation
                         rows2("Des1") = "0.00" : rows2("Dist1") = "0.00"
                         rows2("Des2") = "0.00" : rows2("Dist2") = "0.00"
                         rows2("Des3") = "0.00" : rows2("Dist3") = "0.00"
                         rows2("Des4") = "0.00" : rows2("Dist4") = "0.00"
                         rows2("Des5") = "0.00" : rows2("Dist5") = "0.00"
                         rows4("Registro4") = ""
-                        edar = 0
+                        pointIndex = 0
                     End If
-                    Select Case edar
+                    Select Case pointIndex
                         Case 0
-                            rows2("Trabajo") = TextBox10.Text & rwid.ToString
-                            rows2("Estacion") = String.Format("{0:00.000}", pit1)
-                            rows2("EEje") = String.Format("{0:00.000}", ptr)
+                            rows2("Trabajo") = TextBox10.Text & recordNumber.ToString
+                            rows2("Estacion") = String.Format("{0:00.000}", station)
+                            rows2("EEje") = String.Format("{0:00.000}", centreElevation)
                             ' Example header: road "A", record 81, station 1020, centre 100.25
                             ' gives "A81 1020.000  100.250".
-                            rows4("Registro4") = TextBox10.Text & rwid.ToString & " " & String.Format("{0:00.000}", pit1) & "  " & String.Format("{0:00.000}", ptr)
+                            rows4("Registro4") = TextBox10.Text & recordNumber.ToString & " " & String.Format("{0:00.000}", station) & "  " & String.Format("{0:00.000}", centreElevation)
                             rows2("Des1") = "0.00" : rows2("Dist1") = "0.00"
                             rows2("Des2") = "0.00" : rows2("Dist2") = "0.00"
                             rows2("Des3") = "0.00" : rows2("Dist3") = "0.00"
@@ -979,7 +967,7 @@ Public Class Form1
                             rows2("Dist1") = longY1
                             ' Height is point elevation minus centre. Example: 98.75 - 100.00
                             ' gives "-01.25".
-                            Dim longZ1 As String = String.Format("{0:00.00}", CDbl(row.Cells(3).Value) - CDbl(ptr))
+                            Dim longZ1 As String = String.Format("{0:00.00}", CDbl(row.Cells(3).Value) - CDbl(centreElevation))
                             rows2("Des1") = longZ1
                             ' Negative values get one less space so every value occupies the same
                             ' width. "-01.25" and "01.25" both take 8 characters.
@@ -996,7 +984,7 @@ Public Class Form1
                         Case 1
                             Dim longY2 As String = String.Format("{0:00.00}", row.Cells(2).Value)
                             rows2("Dist2") = longY2
-                            Dim longZ2 As String = String.Format("{0:00.00}", CDbl(row.Cells(3).Value) - CDbl(ptr))
+                            Dim longZ2 As String = String.Format("{0:00.00}", CDbl(row.Cells(3).Value) - CDbl(centreElevation))
                             rows2("Des2") = longZ2
                             If CDbl(longZ2) < 0 Then
                                 rows4("Registro4") = rows4("Registro4") & "  " & longZ2
@@ -1011,7 +999,7 @@ Public Class Form1
                         Case 2
                             Dim longY3 As String = String.Format("{0:00.00}", row.Cells(2).Value)
                             rows2("Dist3") = longY3
-                            Dim longZ3 As String = String.Format("{0:00.00}", CDbl(row.Cells(3).Value) - CDbl(ptr))
+                            Dim longZ3 As String = String.Format("{0:00.00}", CDbl(row.Cells(3).Value) - CDbl(centreElevation))
                             rows2("Des3") = longZ3
                             If CDbl(longZ3) < 0 Then
                                 rows4("Registro4") = rows4("Registro4") & "  " & longZ3
@@ -1026,7 +1014,7 @@ Public Class Form1
                         Case 3
                             Dim longY4 As String = String.Format("{0:00.00}", row.Cells(2).Value)
                             rows2("Dist4") = longY4
-                            Dim longZ4 As String = String.Format("{0:00.00}", CDbl(row.Cells(3).Value) - CDbl(ptr))
+                            Dim longZ4 As String = String.Format("{0:00.00}", CDbl(row.Cells(3).Value) - CDbl(centreElevation))
                             rows2("Des4") = longZ4
                             If CDbl(longZ4) < 0 Then
                                 rows4("Registro4") = rows4("Registro4") & "  " & longZ4
@@ -1041,7 +1029,7 @@ Public Class Form1
                         Case 4
                             Dim longY5 As String = String.Format("{0:00.00}", row.Cells(2).Value)
                             rows2("Dist5") = longY5
-                            Dim longZ5 As String = String.Format("{0:00.00}", CDbl(row.Cells(3).Value) - CDbl(ptr))
+                            Dim longZ5 As String = String.Format("{0:00.00}", CDbl(row.Cells(3).Value) - CDbl(centreElevation))
                             rows2("Des5") = longZ5
                             If CDbl(longZ5) < 0 Then
                                 rows4("Registro4") = rows4("Registro4") & "  " & longZ5
@@ -1056,11 +1044,11 @@ Public Class Form1
                                 rows4("Registro4") = rows4("Registro4") & "   " & longY5
                             End If
                     End Select
-                    edar = edar + 1
+                    pointIndex = pointIndex + 1
                 End If
             Next
             ' The last station has no next one to flush it.
-            If Not node Then table2.Rows.Add(rows2) : table4.Rows.Add(rows4)
+            If Not firstStation Then table2.Rows.Add(rows2) : table4.Rows.Add(rows4)
 
             Dim dv3 As DataView = New DataView(table2)
             DataGridView2.DataSource = dv3
@@ -1072,10 +1060,8 @@ Public Class Form1
 
             DataGridView4.SelectAll()
 
-            Dim dirC3D As String = fileName10
-
             ' Only the Registro4 lines go to the .vf file. The table2 grid is for display only.
-            System.IO.File.WriteAllText(dirC3D, _
+            System.IO.File.WriteAllText(vfReportOutputFile, _
                                         DataGridView4.GetClipboardContent.GetText.TrimEnd())
 
             DataGridView4.ClearSelection()
