@@ -65,7 +65,7 @@ namespace Rendarex.SelneLor
         // the drawing untouched.
         if (p.Point(out pBottomLeft, "") &&
           p.Point(pBottomLeft, out pTopRight, Notices.SelPt_TopRight) &&
-          p.DoubleNumber(out double spacingGrid, Notices.SelGridSpace, 20d))
+          p.DoubleNumber(out double spacingGrid, Notices.SelGridSpace, App_Constants.DEFAULT_GRID_SIZE))
         {
           // Creacion del nuevo gridUtm
           GridUTM gridUtm = new GridUTM(pBottomLeft, pTopRight, spacingGrid);

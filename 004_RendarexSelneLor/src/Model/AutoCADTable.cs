@@ -58,7 +58,7 @@ namespace Rendarex.SelneLor.Model
         public virtual void SetRowHeight()
         {
             // Rows are three text heights tall; text size 1.0 gives rows of 3.0.
-            this.EntTable.SetRowHeight(3 * this.Tab_Style.TextSize);
+            this.EntTable.SetRowHeight(App_Constants.ROW_HEIGHT * this.Tab_Style.TextSize);
         }
 
         public virtual void SetColumnWidth()

@@ -232,7 +232,7 @@ namespace Rendarex.SelneLor.Model
             text.Position = insPt;
             text.Rotation = rotation;
             // Label height is 5% of the spacing; a spacing of 100 gives text 5 high.
-            text.Height = Size * 0.05;
+            text.Height = Size * App_Constants.TEXT_HEIGHT;
             text.Layer = this.Layer.Name;
             entList.Add(text);
         }
