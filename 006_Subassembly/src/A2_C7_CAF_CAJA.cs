@@ -3,7 +3,6 @@ using System.IO;
 using System.Reflection;
 namespace Subassembly
 {
-    using System.Collections.Generic;
 
     /// <summary>
     /// Each public method forwards to the matching method on the single shared proxy instance,
